@@ -59,4 +59,14 @@ Namespace My
             End Get
         End Property
     End Class
+    
+    <Global.Microsoft.VisualBasic.HideModuleNameAttribute()>  _
+    Friend Module MySettingsProperty
+        
+        Friend ReadOnly Property Settings() As Global.PlaylistManagerMigration.My.MySettings
+            Get
+                Return Global.PlaylistManagerMigration.My.MySettings.Default
+            End Get
+        End Property
+    End Module
 End Namespace
