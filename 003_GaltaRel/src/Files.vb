@@ -490,7 +490,8 @@ L0:
 
             FileOperation = New SystemCommons.SHFILEOPSTRUCT
 
-            RaiseMyEvent(12, 0, 0, 0, String.Empty, String.Empty, String.Empty, "FileCopy", e.Cancelled, e.Result)
+            ' e.Result is never set, and reading it after a cancel throws, which would skip this line.
+            RaiseMyEvent(12, 0, 0, 0, String.Empty, String.Empty, String.Empty, "FileCopy", e.Cancelled, Nothing)
 
         End Sub
 
