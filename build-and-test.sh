@@ -10,6 +10,7 @@ for source in stubs/native/*.c; do
   name=$(basename "$source" .c)
   gcc -shared -fPIC -O2 -Wall -Wno-format-truncation $(pkg-config --cflags mono-2) -o "bin/lib$name.so" "$source"
 done
+cp stubs/native/*.dll.config bin/
 runner=$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')xunit.runner.console/2.9.3/tools/net472/xunit.console.exe
 home=$(mktemp -d)
 run=(mono "$runner" bin/Tests.dll -noappdomain -parallel none -xml "$home/results.xml")

@@ -18,6 +18,9 @@ Public Class MediaInfo
         Done = 12
         Cancel = 13
         Dane = 20
+        VideoRenderer = 21
+        WindowsMedia = 22
+        InfoString = 23
     End Enum
     ''' <summary>
     ''' A value type. Code that copies MediaInfos into a local and edits the copy does not change

@@ -115,6 +115,7 @@ Public Class OGG
 
         Str = New FileStream(AudioFilePath, FileMode.Open, FileAccess.Read, FileShare.Read) 'inicjalizacja struumienia
         br = New BinaryReader(Str) 'inicjalizacja strumienia binarnego
+        m_filename = AudioFilePath
 
         Byty = br.ReadBytes(4)
         Nstr = CvtByteToString
@@ -137,15 +138,19 @@ Public Class OGG
             Str.Position = 39
 
             '## READ SAMPLE LOAD AND FREQUENCY PARAMETR FROM TAG VORBIS 1 ##
+            NByte = br.ReadByte 'channels
+            sample_rate = br.ReadInt32
+            bitrate_maximum = br.ReadInt32
+            bitrate_nominal = br.ReadInt32
+            bitrate_minimum = br.ReadInt32
             Str.Position = &H54
             ' With a 58-byte first page, offset 84 is byte 26 of the second page header, its
             ' segment count, so the skip passes over its segment table.
             NByte = br.ReadByte 'Vendor Size 32 odczyt
             Str.Position += NByte 'przejscie
 
-            Byty = br.ReadBytes(12) 'Tag vorbis1
-            Nstr = CvtByteToString
-            If Nstr.Contains("vorbis3") Then
+            Byty = br.ReadBytes(7) 'Tag vorbis3
+            If EqualArray(Byty, vorbis3) Then
                 If includetag = True Then
                     ReadVorbisComment(br)
                 End If 'includetag = True
@@ -231,6 +236,7 @@ Public Class OGG
             End If
             Dim name As String = commentText.Substring(0, delim)
             Dim value As String = commentText.Substring(delim + 1)
+            AddTag(name, value)
         Next
     End Sub
 
@@ -643,6 +649,7 @@ Public Class OGG
         End Get
         Set(value As String)
             tags.Remove("TITLE")
+            AddTag("TITLE", value)
         End Set
     End Property
 
@@ -656,6 +663,7 @@ Public Class OGG
         End Get
         Set(value As String)
             tags.Remove("VERSION")
+            AddTag("VERSION", value)
         End Set
     End Property
 
@@ -670,6 +678,7 @@ Public Class OGG
         End Get
         Set(value As String)
             tags.Remove("ALBUM")
+            AddTag("ALBUM", value)
         End Set
     End Property
 
@@ -683,6 +692,7 @@ Public Class OGG
         End Get
         Set(value As String)
             tags.Remove("TRACKNUMBER")
+            AddTag("TRACKNUMBER", value)
         End Set
     End Property
 
@@ -696,6 +706,7 @@ Public Class OGG
         End Get
         Set(value As String)
             tags.Remove("ARTIST")
+            AddTag("ARTIST", value)
         End Set
     End Property
 
@@ -709,6 +720,7 @@ Public Class OGG
         End Get
         Set(value As String)
             tags.Remove("PERFORMER")
+            AddTag("PERFORMER", value)
         End Set
     End Property
 
@@ -722,6 +734,7 @@ Public Class OGG
         End Get
         Set(value As String)
             tags.Remove("COPYRIGHT")
+            AddTag("COPYRIGHT", value)
         End Set
     End Property
 
@@ -736,6 +749,7 @@ Public Class OGG
         End Get
         Set(value As String)
             tags.Remove("LICENSE")
+            AddTag("LICENSE", value)
         End Set
     End Property
 
@@ -749,6 +763,7 @@ Public Class OGG
         End Get
         Set(value As String)
             tags.Remove("ORGANIZATION")
+            AddTag("ORGANIZATION", value)
         End Set
     End Property
 
@@ -762,6 +777,7 @@ Public Class OGG
         End Get
         Set(value As String)
             tags.Remove("DESCRIPTION")
+            AddTag("DESCRIPTION", value)
         End Set
     End Property
 
@@ -775,6 +791,7 @@ Public Class OGG
         End Get
         Set(value As String)
             tags.Remove("GENRE")
+            AddTag("GENRE", value)
         End Set
     End Property
 
@@ -788,6 +805,7 @@ Public Class OGG
         End Get
         Set(value As String)
             tags.Remove("DATE")
+            AddTag("DATE", value)
         End Set
     End Property
 
@@ -801,6 +819,7 @@ Public Class OGG
         End Get
         Set(value As String)
             tags.Remove("LOCATION")
+            AddTag("LOCATION", value)
         End Set
     End Property
 
@@ -814,6 +833,7 @@ Public Class OGG
         End Get
         Set(value As String)
             tags.Remove("CONTACT")
+            AddTag("CONTACT", value)
         End Set
     End Property
 
@@ -827,6 +847,7 @@ Public Class OGG
         End Get
         Set(value As String)
             tags.Remove("ISRC")
+            AddTag("ISRC", value)
         End Set
     End Property
 
@@ -840,6 +861,7 @@ Public Class OGG
         End Get
         Set(value As String)
             tags.Remove("COMMENT")
+            AddTag("COMMENT", value)
         End Set
     End Property
 
@@ -847,6 +869,7 @@ Public Class OGG
         Dim toRemove As New List(Of String)
         Dim kvp as KeyValuePair(Of String, List(Of string))
         For Each kvp in tags
+            If Array.IndexOf(New String() {"TITLE", "VERSION", "ALBUM", "TRACKNUMBER", "ARTIST", "PERFORMER", "COPYRIGHT", "LICENSE", "ORGANIZATION", "DESCRIPTION", "GENRE", "DATE", "LOCATION", "CONTACT", "ISRC", "COMMENT"}, kvp.Key) < 0 Then toRemove.Add(kvp.Key)
         Next
         Dim s as String
         For Each s in toRemove
@@ -891,7 +914,9 @@ Public Class OGG
     End Property
         
     Public Sub AddTag(byval name as String, byval content as string)
-        
+        name = name.Trim().ToUpperInvariant()
+        If Not tags.ContainsKey(name) Then tags.Add(name, New List(Of String))
+        tags(name).Add(content)
     End Sub
 
     ''' <summary>
