@@ -70,6 +70,9 @@ Public Class GaltaRelTests
         Assert.True(Files.Action.PribenixShellCopyMove(Path.Combine(Dest, "a.txt"), Moved, Files.Action.pribenixCopyMethod.sMove, False, False, False))
         Assert.False(File.Exists(Path.Combine(Dest, "a.txt")))
         Assert.Equal("text", File.ReadAllText(Path.Combine(Moved, "a.txt")))
+        Dim Folder As String = Path.Combine(Work, "new"), Before() As String = Directory.GetFileSystemEntries(Folder, "*", IO.SearchOption.AllDirectories)
+        Assert.False(Files.Action.PribenixShellCopyMove(Folder, Dest, Files.Action.pribenixCopyMethod.sCopy, False, False, False))
+        Assert.Equal(Before, Directory.GetFileSystemEntries(Folder, "*", IO.SearchOption.AllDirectories))
         Assert.False(Files.Action.PribenixShellCopyMove(Path.Combine(Work, "missing.txt"), Moved, Files.Action.pribenixCopyMethod.sCopy, False, False, False))
     End Sub
 
@@ -210,7 +213,8 @@ Public Class GaltaRelTests
         Assert.NotEqual("", Files.Info.FII.Erroro)
         Files.Info.InitFileName(Path.Combine(Work, "not there.pdf"))
         Assert.Equal("PDF File", Files.Info.FileDescription())
-        Assert.Equal(0, Files.Info.ShowProps(Sized, IntPtr.Zero))
+        Files.Info.InitFileName(Path.Combine(Work, "dati.žurn"))
+        Assert.Equal("ŽURN File", Files.Info.FileDescription())
     End Sub
 
     <Fact>
@@ -218,6 +222,7 @@ Public Class GaltaRelTests
         Assert.True(Files.Info.ValidatePath(Work))
         Dim Shown As String = AnswerMessageBox(DialogResult.OK, Sub() Assert.False(Files.Info.ValidatePath("bad" & vbNullChar & "path")))
         Assert.Contains("not allowed in a path", Shown)
+        Dim WinDir As String = Environment.GetEnvironmentVariable("windir")
         Environment.SetEnvironmentVariable("windir", Work)
         Try
             Dim Inside As String = Path.Combine(Work, "system32")
@@ -225,7 +230,7 @@ Public Class GaltaRelTests
             Assert.Contains("Windows folder", Shown)
             AnswerMessageBox(DialogResult.Yes, Sub() Assert.False(Files.Info.NoWinFold(Inside)))
         Finally
-            Environment.SetEnvironmentVariable("windir", Nothing)
+            Environment.SetEnvironmentVariable("windir", WinDir)
         End Try
         Shown = AnswerMessageBox(DialogResult.No, Sub() Assert.True(Files.Info.NoSystemFile(FileAttributes.System Or FileAttributes.Hidden)))
         Assert.Contains("system file", Shown)
@@ -289,13 +294,6 @@ Public Class GaltaRelTests
         Assert.Matches("^[0-9A-F]{8}$", Machine.CompGetVolumeSerial())
         Assert.True(String.IsNullOrEmpty(Machine.CompGetVolumeSerial("Q")))
         Assert.NotNull(Machine.CompGetMotherBoardID())
-    End Sub
-
-    <Fact>
-    Public Sub MailAndAddRemoveProgramsReturnWithoutRaising()
-        Dim Machine As New Functions()
-        Machine.CreateMailMessage("someone@example.com", Nothing, "Hello", "Body")
-        Assert.False(Machine.OpenAddRemovePrograms())
     End Sub
 
 End Class

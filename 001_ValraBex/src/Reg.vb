@@ -450,6 +450,7 @@ Public Class Reg
         If (UsePreset) Then
             KeyName = "SOFTWARE\Ixvonix Software\" & Helper.SoftName & "\" & KeyName
         End If
+        If ValueType = RegistryValueKind.String Then Value = CStr(Value)
         My.Computer.Registry.SetValue("HKEY_CURRENT_USER\" & KeyName, ValueName, Value, ValueType)
 
     End Sub

@@ -490,7 +490,7 @@ L0:
 
             FileOperation = New SystemCommons.SHFILEOPSTRUCT
 
-            ' e.Result is never set, and reading it after a cancel throws, which would skip this line.
+            ' e.Result is never set.
             RaiseMyEvent(12, 0, 0, 0, String.Empty, String.Empty, String.Empty, "FileCopy", e.Cancelled, Nothing)
 
         End Sub

@@ -59,9 +59,9 @@ Module Program
         Files.Info.ShowProps(A, IntPtr.Zero)
 
         ' G6 (the message boxes of ValidatePath, NoWinFold and NoSystemFile need a bad path, the
-        ' Windows folder or a system file: none here)
+        ' Windows folder or a system file: none here; NoWinFold reads windir, which Windows sets)
         Console.WriteLine("G6 ValidatePath: " & Files.Info.ValidatePath(A))
-        Console.WriteLine("G6 NoSystemFile: " & Files.Info.NoSystemFile(A))
+        Console.WriteLine("G6 NoSystemFile: " & Files.Info.NoSystemFile(A) & ", NoWinFold: " & Files.Info.NoWinFold(A))
         Console.WriteLine("G6 IfArchiveTypeFolder a.cab\x: " & Files.Info.IfArchiveTypeFolder("a.cab\x") & ", IfWebPath http://x: " & Files.Info.IfWebPath("http://x"))
 
         ' G7
@@ -78,7 +78,7 @@ Module Program
         Dim Machine As New Functions()
         Console.WriteLine("G8 processor " & Machine.CompGetProcessorId() & ", MAC " & Machine.CompGetMACAddress() & ", volume " & Machine.CompGetVolumeSerial() & ", board '" & Machine.CompGetMotherBoardID() & "'")
         Machine.CreateMailMessage("someone@example.com", Nothing, "Hello", "From the example")
-        Console.WriteLine("G9 CreateMailMessage handed on; OpenAddRemovePrograms: " & Machine.OpenAddRemovePrograms())
+        Console.WriteLine("G9 CreateMailMessage returned (Mono does not pass a mailto: URL on); OpenAddRemovePrograms: " & Machine.OpenAddRemovePrograms())
     End Sub
 
     Private Sub OnConnection(ByVal ID As Helper.ConnectionTypes, ByVal SIData1 As Short, ByVal SIData2 As Short, ByVal SIData3 As Short, ByVal SIData1Plus As String, ByVal SIData2Plus As String, ByVal SIData3Plus As String, ByVal PlainText As String, ByRef AddData As Object, ByRef AddData2 As Object)

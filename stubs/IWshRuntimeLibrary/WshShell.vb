@@ -7,7 +7,6 @@ Imports System.IO
 Namespace IWshRuntimeLibrary
 
     Public Interface IWshShortcut
-        ReadOnly Property FullName As String
         Property Arguments As String
         Property Description As String
         Property Hotkey As String
@@ -40,7 +39,7 @@ Namespace IWshRuntimeLibrary
             Me.FullName = FullName
         End Sub
 
-        Public ReadOnly Property FullName As String Implements IWshShortcut.FullName
+        Private ReadOnly FullName As String
         Public Property Arguments As String = "" Implements IWshShortcut.Arguments
         Public Property Description As String = "" Implements IWshShortcut.Description
         Public Property Hotkey As String = "" Implements IWshShortcut.Hotkey

@@ -33,12 +33,6 @@ Namespace System.Management
             Me.Items = Items
         End Sub
 
-        Public ReadOnly Property Count As Integer
-            Get
-                Return Items.Count
-            End Get
-        End Property
-
         Public Function GetEnumerator() As IEnumerator(Of ManagementObject) Implements IEnumerable(Of ManagementObject).GetEnumerator
             Return Items.GetEnumerator()
         End Function
@@ -66,9 +60,6 @@ Namespace System.Management
         Protected ReadOnly Path As String
         Private Properties As New Dictionary(Of String, Object)(StringComparer.OrdinalIgnoreCase)
 
-        Public Sub New()
-        End Sub
-
         ''' <summary>A class name, or one instance as Class.Key="Value".</summary>
         Public Sub New(ByVal Path As String)
             Me.Path = Path
@@ -78,14 +69,11 @@ Namespace System.Management
             Me.Properties = Properties
         End Sub
 
-        Default Public Property Item(ByVal PropertyName As String) As Object
+        Default Public ReadOnly Property Item(ByVal PropertyName As String) As Object
             Get
                 If Not Properties.ContainsKey(PropertyName) Then Throw New ManagementException("Not found")
                 Return Properties(PropertyName)
             End Get
-            Set(ByVal value As Object)
-                Properties(PropertyName) = value
-            End Set
         End Property
 
         ''' <summary>Loads the instance the path names; throws when there is none.</summary>
@@ -139,7 +127,7 @@ Namespace System.Management
             Select Case ClassName.ToLowerInvariant()
                 Case "win32_processor"
                     For Each Cpu As Dictionary(Of String, String) In Processors()
-                        Found.Add(Instance("DeviceID", "CPU" & Found.Count, "ProcessorId", ProcessorId(Cpu)))
+                        Found.Add(Instance("ProcessorId", ProcessorId(Cpu)))
                     Next
                 Case "win32_networkadapterconfiguration"
                     Dim Adapters = From Dir In Directory.GetDirectories("/sys/class/net")
@@ -147,7 +135,7 @@ Namespace System.Management
                                    Order By CInt(File.ReadAllText(Dir & "/ifindex"))
                     For Each Adapter As String In Adapters
                         Dim Flags As Integer = Convert.ToInt32(File.ReadAllText(Adapter & "/flags").Trim(), 16)
-                        Found.Add(Instance("Description", IO.Path.GetFileName(Adapter), "IPEnabled", (Flags And 1) <> 0,
+                        Found.Add(Instance("IPEnabled", (Flags And 1) <> 0,
                                            "MacAddress", File.ReadAllText(Adapter & "/address").Trim().ToUpperInvariant()))
                     Next
                 Case "win32_logicaldisk"

@@ -144,6 +144,15 @@ int32_t RegEnumKeyA(int32_t hKey, int32_t dwIndex, char *lpName, int32_t cbName)
     return result;
 }
 
+/* The length of a UTF-8 name in the UTF-16 characters of the caller's string. */
+static int32_t characters(const char *name)
+{
+    int32_t count = 0;
+    for (const unsigned char *p = (const unsigned char *)name; *p; p++)
+        count += (*p & 0xC0) == 0x80 ? 0 : *p >= 0xF0 ? 2 : 1;
+    return count;
+}
+
 /* Only the name is asked for by the callers: lpType, lpData and lpcbData come as 0. */
 int32_t RegEnumValueA(int32_t hKey, int32_t dwIndex, char *lpValueName, int32_t *lpcbValueName, int32_t lpReserved, int32_t lpType, int32_t lpData, int32_t lpcbData)
 {
@@ -159,7 +168,7 @@ int32_t RegEnumValueA(int32_t hKey, int32_t dwIndex, char *lpValueName, int32_t 
         result = ERROR_MORE_DATA;
     } else {
         strcpy(lpValueName, names[dwIndex]);
-        *lpcbValueName = (int32_t)strlen(names[dwIndex]);
+        *lpcbValueName = characters(names[dwIndex]);
     }
     free_names(names, count);
     return result;

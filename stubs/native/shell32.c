@@ -6,10 +6,10 @@
  * Built by gcc into libshell32.so beside the assemblies that call it.
  */
 #define _GNU_SOURCE
-#include <ctype.h>
 #include <dirent.h>
 #include <errno.h>
 #include <limits.h>
+#include <locale.h>
 #include <stdint.h>
 #include <stdio.h>
 #include <stdlib.h>
@@ -17,6 +17,7 @@
 #include <sys/stat.h>
 #include <time.h>
 #include <unistd.h>
+#include <wctype.h>
 
 #define FO_MOVE 1
 #define FO_COPY 2
@@ -27,6 +28,7 @@
 #define FOF_ALLOWUNDO 0x40
 #define ERROR_FILE_NOT_FOUND 2
 #define ERROR_ACCESS_DENIED 5
+#define DE_DESTSUBTREE 0x76
 #define DE_INVALIDFILES 0x7C
 #define FILE_ATTRIBUTE_DIRECTORY 0x10
 #define SHGFI_TYPENAME 0x400
@@ -272,6 +274,24 @@ static int to_trash(const char *path)
     return 0;
 }
 
+/* Whether path, or the nearest folder above it that exists, is folder or lies under it. */
+static int inside(const char *path, const char *folder)
+{
+    char at[PATH_MAX], real[PATH_MAX], top[PATH_MAX];
+    size_t n;
+    if (!is_dir(folder) || !realpath(folder, top))
+        return 0;
+    snprintf(at, sizeof at, "%s", path);
+    while (!realpath(at, real)) {
+        char *slash = strrchr(at, '/');
+        if (!slash || slash == at)
+            return 0;
+        *slash = '\0';
+    }
+    n = strlen(top);
+    return strncmp(real, top, n) == 0 && (real[n] == '\0' || real[n] == '/');
+}
+
 static int copy_or_move(int move, const char *from, const char *to, int rename_on_collision)
 {
     char target[PATH_MAX], a[PATH_MAX], b[PATH_MAX];
@@ -328,6 +348,11 @@ int32_t SHFileOperationW(SHFILEOPSTRUCTW *op)
                 snprintf(target, sizeof target, "%s/%s", to[0], base_name(from[i]));
                 snprintf(parent, sizeof parent, "%s", to[0]);
             }
+            /* As in Windows, a folder is not copied or moved into itself or a folder under it. */
+            if (inside(parent, from[i])) {
+                result = DE_DESTSUBTREE;
+                break;
+            }
             if (make_dirs(parent) != 0 || copy_or_move(op->wFunc == FO_MOVE, from[i], target, collision) != 0)
                 result = ERROR_ACCESS_DENIED;
             break;
@@ -353,12 +378,23 @@ int32_t SHFileOperationW(SHFILEOPSTRUCTW *op)
     return result;
 }
 
+/* UTF-8 text as UTF-16, by character (one above U+FFFF takes two units). */
 static void put_utf16(uint16_t *out, size_t size, const char *text)
 {
-    size_t i = 0;
-    for (; text[i] && i + 1 < size; i++)
-        out[i] = (unsigned char)text[i];
-    out[i] = 0;
+    size_t at = 0;
+    const unsigned char *p = (const unsigned char *)text;
+    while (*p && at + 2 < size) {
+        int extra = *p >= 0xF0 ? 3 : *p >= 0xE0 ? 2 : *p >= 0xC0 ? 1 : 0;
+        uint32_t c = extra ? *p & (0x3F >> extra) : *p;
+        for (p++; extra-- > 0 && (*p & 0xC0) == 0x80; p++)
+            c = c << 6 | (*p & 0x3F);
+        if (c >= 0x10000) {
+            out[at++] = (uint16_t)(0xD800 + ((c - 0x10000) >> 10));
+            c = 0xDC00 + ((c - 0x10000) & 0x3FF);
+        }
+        out[at++] = (uint16_t)c;
+    }
+    out[at] = 0;
 }
 
 /* Windows's text for a type no program registered: "TXT File", "File", "File folder". */
@@ -366,6 +402,7 @@ intptr_t SHGetFileInfoW(const uint16_t *pszPath, uint32_t dwFileAttributes, SHFI
 {
     char *path = utf8_of(pszPath, NULL), type[80];
     const char *dot = strrchr(base_name(path), '.');
+    static locale_t unicode;
     int folder;
     (void)cbFileInfo;
     if (uFlags & SHGFI_USEFILEATTRIBUTES) {
@@ -379,17 +416,21 @@ intptr_t SHGetFileInfoW(const uint16_t *pszPath, uint32_t dwFileAttributes, SHFI
     if (folder) {
         snprintf(type, sizeof type, "File folder");
     } else if (dot && dot[1]) {
-        int n = snprintf(type, sizeof type, "%s File", dot + 1);
-        for (int i = 0; i < n && type[i] != ' '; i++)
-            type[i] = (char)toupper((unsigned char)type[i]);
+        snprintf(type, sizeof type, "%s File", dot + 1);
     } else {
         snprintf(type, sizeof type, "File");
     }
     memset(psfi, 0, sizeof *psfi);
     psfi->iIcon = folder ? 3 : 0;
     put_utf16(psfi->szDisplayName, 260, base_name(path));
-    if (uFlags & SHGFI_TYPENAME)
+    if (uFlags & SHGFI_TYPENAME) {
         put_utf16(psfi->szTypeName, 80, type);
+        /* The extension is upper-cased by character, in Unicode's case mapping. */
+        if (!unicode)
+            unicode = newlocale(LC_CTYPE_MASK, "C.UTF-8", (locale_t)0);
+        for (int i = 0; !folder && dot && dot[1] && psfi->szTypeName[i] && psfi->szTypeName[i] != ' '; i++)
+            psfi->szTypeName[i] = (uint16_t)(unicode ? towupper_l(psfi->szTypeName[i], unicode) : towupper(psfi->szTypeName[i]));
+    }
     free(path);
     return 1;
 }
