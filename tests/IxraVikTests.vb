@@ -17,9 +17,9 @@ Public Class IxraVikTests
         Directory.Delete(Work, True)
     End Sub
 
-    Private Function WavFile(ByVal Milliseconds As Integer, Optional ByVal Channels As Short = 2) As String
-        Dim FilePath As String = Path.Combine(Work, "tone" & Channels & ".wav")
-        MediaFiles.Wav(FilePath, Milliseconds, Channels)
+    Private Function WavFile(ByVal Milliseconds As Integer) As String
+        Dim FilePath As String = Path.Combine(Work, "tone.wav")
+        MediaFiles.Wav(FilePath, Milliseconds)
         Return FilePath
     End Function
 
@@ -60,8 +60,10 @@ Public Class IxraVikTests
         Dim Player As New MCI.AudioMCIPlayer With {.Filename = Wav}
         Assert.True(Player.OpenAudio(Wav, Player.Jako))
         Assert.Equal(5000, MediaInfo.MediaInfos.Duration)
-        Assert.Equal("WAV - Bitrate:  Channel: Stereo Time: 00:00:05", MediaInfo.MediaInfos.FormString)
+        Assert.Equal("WAV - Bitrate: 16 Channel: Stereo Frequency: 8000 Time: 00:00:05", MediaInfo.MediaInfos.FormString)
         Assert.Equal(New FileInfo(Wav).Length, MediaInfo.MediaInfos.Size)
+        Assert.False(Player.PlayAudio(9000))
+        Assert.Equal("The value is outside the range this device accepts.", MediaInfo.MediaInfos.LastError)
         Assert.True(Player.PlayAudio(1000, 4000))
         Assert.True(Player.IsDevicePlaying)
         Assert.InRange(Player.PositionInMS, 1000, 3999)
@@ -105,6 +107,11 @@ Public Class IxraVikTests
         Assert.Equal(125400, MediaInfo.MediaInfos.Duration)
         Assert.Equal("AVI - W: 640 H: 480 - 00:02:05", MediaInfo.MediaInfos.FormString)
         Assert.Equal(25000, MediaInfo.MediaInfos.Frequency)
+        Assert.False(Player.PlayMovie(200000))
+        Assert.True(Player.PlayMovie(1000, 1400))
+        Threading.Thread.Sleep(700)
+        Assert.False(Player.IsDevicePlaying)
+        Assert.Equal(1400, Player.PositionInMS)
         Assert.True(Player.PlayMovie(1000))
         Assert.Equal(3135, Player.DurationInFrames)
         Player.SetMovieSizeLocation(0, 0, 320, 240)
@@ -132,15 +139,15 @@ Public Class IxraVikTests
     End Sub
 
     <Fact>
-    Public Sub MediaInfoReadsLengthBitsAndChannels()
-        Dim Wav As String = WavFile(1500, 1)
+    Public Sub MediaInfoReadsLengthBitsChannelsAndFrequency()
+        Dim Wav As String = Path.Combine(Work, "voice.wav")
+        MediaFiles.Wav(Wav, 3700, 1, 8, 22050)
         Dim Info As New MCI.MCIMediaInfo
         Assert.True(Info.OpenAudio("info", Wav))
         Info.GetAudioInfo("info", Wav)
-        Assert.Equal(1500, MediaInfo.MediaInfos.Duration)
-        Assert.Equal(16, MediaInfo.MediaInfos.Bitrate)
-        Assert.Equal("Mono", MediaInfo.MediaInfos.StereoMode)
-        Assert.Equal("00:00:02", MediaInfo.MediaInfos.TimeLength)
+        Assert.Equal(3700, MediaInfo.MediaInfos.Duration)
+        Assert.Equal(22050, MediaInfo.MediaInfos.Frequency)
+        Assert.Equal("WAV - Bitrate: 8 Channel: Mono Frequency: 22050 Time: 00:00:04", MediaInfo.MediaInfos.FormString)
         Info.ClosePlaybackAlias("info")
         Assert.False(Info.OpenAudio("text", Path.Combine(Work, "missing.wav")))
     End Sub
@@ -229,7 +236,27 @@ Public Class IxraVikTests
         Assert.Null(Again("MOOD"))
         Assert.Equal(5, Again.TagsCount)
         Assert.Equal(Reader.Vendor, Again.Vendor)
+        Dim Saved() As Byte = File.ReadAllBytes(Ogg), At As Integer = 0
+        Do While At < Saved.Length
+            Dim Page() As Byte = Saved.Skip(At).Take(27 + Saved(At + 26) + Saved.Skip(At + 27).Take(Saved(At + 26)).Sum(Function(b) CInt(b))).ToArray()
+            Dim Stored As UInteger = BitConverter.ToUInt32(Page, 22)
+            Array.Clear(Page, 22, 4)
+            Assert.Equal(Stored, OggCrc(Page))
+            At += Page.Length
+        Loop
     End Sub
+
+    ''' <summary>Ogg's page checksum: CRC-32, polynomial 0x04C11DB7, MSB first, from 0, no final XOR.</summary>
+    Private Shared Function OggCrc(ByVal Page() As Byte) As UInteger
+        Dim Crc As UInteger = 0
+        For Each b As Byte In Page
+            Crc = Crc Xor (CUInt(b) << 24)
+            For Bit As Integer = 1 To 8
+                Crc = If((Crc And &H80000000UI) <> 0, (Crc << 1) Xor &H4C11DB7UI, Crc << 1)
+            Next
+        Next
+        Return Crc
+    End Function
 
     <Fact>
     Public Sub OggRecognisesOnlyVorbisAndReadsTagsWhenAsked()
@@ -269,8 +296,9 @@ Public Class IxraVikTests
 
     <Fact>
     Public Sub OggTagsCountValuesAndKeepTheirIndexBounds()
-        Dim Reader As New Global.IxraVik.Audio.OGG
-        Reader.GetFileInformation(OggFile("v", 0, "ARTIST=a", "artist=b", "Mood=calm"), True)
+        Dim Reader As New Global.IxraVik.Audio.OGG, Ogg As String = OggFile("v", 0, "ARTIST=a", "artist=b", "Mood=calm")
+        Reader.GetFileInformation(Ogg, True)
+        Reader.GetFileInformation(Ogg, True)
         Assert.Equal(3, Reader.TagsCount)
         Assert.Equal({"a", "b"}, Reader(" Artist "))
         Assert.False(Reader.RemoveTag("ARTIST", 2))
@@ -314,6 +342,11 @@ Public Class IxraVikTests
         MediaFiles.Swf(Swf, 550, 400, 24, 300, "CWS")
         Assert.False(Flash.SWF_Info.GetHeaderData(Swf))
         Assert.True(Flash.SWF_Info.isCompressed)
+        MediaFiles.Swf(Swf, 550, 400, 23, 300, "FWS", 250)
+        Assert.True(Flash.SWF_Info.GetHeaderData(Swf))
+        Assert.False(Flash.SWF_Info.isCompressed)
+        Assert.Equal(24, MediaInfo.MediaInfos.FrameRate)
+        Assert.False(Flash.SWF_Info.GetHeaderData(Path.Combine(Work, "missing.swf")))
         MediaFiles.Swf(Swf, 550, 400, 24, 300, "FXS")
         Assert.False(New Global.IxraVik.Video.Flash().SWF_Info.GetHeaderData(Swf))
     End Sub
@@ -332,10 +365,11 @@ Public Class IxraVikTests
     <Fact>
     Public Sub ResetMediaInfosClearsAllButTheRectanglesPlace()
         MediaInfo.MediaInfos.Duration = 5
+        MediaInfo.MediaInfos.FrameCount = 300
         MediaInfo.MediaInfos.FormString = "x"
         MediaInfo.MediaInfos.MediaRectangle = New Drawing.Rectangle(3, 4, 5, 6)
         MediaInfo.ResetMediaInfos()
-        Assert.Equal(0, MediaInfo.MediaInfos.Duration)
+        Assert.Equal({0, 0}, {MediaInfo.MediaInfos.Duration, MediaInfo.MediaInfos.FrameCount})
         Assert.Equal("", MediaInfo.MediaInfos.FormString)
         Assert.Equal("00:00:00", MediaInfo.MediaInfos.TimeLength)
         Assert.Equal(New Drawing.Rectangle(3, 4, 0, 0), MediaInfo.MediaInfos.MediaRectangle)

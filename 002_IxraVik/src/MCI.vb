@@ -516,6 +516,7 @@ Public Class MCI
                 End If
 
                 If iReturn <> 0 Then MediaInfo.MediaInfos.LastError = GetError(iReturn)
+                Dim playReturn As Integer = iReturn
                 ' A position of 0 right after asking to start past 0 means the start point did not
                 ' take effect. This raises the ID 0 event before going on.
                 If (Me.PositionInMS = 0) And (SeekTo > 0) Then
@@ -529,6 +530,7 @@ Public Class MCI
                         Return Nothing
                     End If
                 End If
+                iReturn = playReturn
             Else
                 iReturn = mciSendString("play " & Me.Jako & "", "", 0, 0)
             End If
@@ -656,7 +658,10 @@ Public Class MCI
                 Else
                     iReturn = mciSendString("play " & Me.Jako & " from " & SeekTo, "", 0, 0)
                 End If
+            Else
+                iReturn = mciSendString("play " & Me.Jako & "", "", 0, 0)
             End If
+            Dim playReturn As Integer = iReturn
             If (Me.PositionInMS = 0) And (SeekTo > 0) Then
                 cppResumePos = True
                 RaiseEvent Connection(&H0, cppResumePos, 0)
@@ -668,7 +673,7 @@ Public Class MCI
                     Return Nothing
                 End If
             End If
-            iReturn = mciSendString("play " & Me.Jako & "", "", 0, 0)
+            iReturn = playReturn
 
             If iReturn <> 0 Then
                 MediaInfo.MediaInfos.LastError = GetError(iReturn)
@@ -929,6 +934,7 @@ Public Class MCI
             MediaInfo.MediaInfos.Duration = Val(sReturn)
             iReturn = mciSendString("status " & Aliaso & " bitspersample", sReturn, 128, 0)
             MediaInfo.MediaInfos.Bitrate = Val(sReturn)
+            MediaInfo.MediaInfos.BitrateStr = CStr(MediaInfo.MediaInfos.Bitrate)
             iReturn = mciSendString("status " & Aliaso & " channels", sReturn, 128, 0)
             ' Channel counts other than 0, 1 or 2 leave StereoMode as ResetMediaInfos left it.
             MediaInfo.MediaInfos.StereoModeVal = CShort(Val(sReturn))
@@ -946,7 +952,8 @@ Public Class MCI
             MediaInfo.MediaInfos.TimeLength = TimeSpan.FromSeconds(Math.Round(MediaInfo.MediaInfos.Duration / 1000)).ToString
             ' Samples is set to the duration in ms, not to a sample count.
             MediaInfo.MediaInfos.Samples = MediaInfo.MediaInfos.Duration
-            MediaInfo.MediaInfos.Frequency = MediaInfo.MediaInfos.Frequency
+            iReturn = mciSendString("status " & Aliaso & " samplespersec", sReturn, 128, 0)
+            MediaInfo.MediaInfos.Frequency = Val(sReturn)
 
             ' IIf evaluates both branches before choosing. The StereoMode test is true for any
             ' non-empty text.

@@ -61,6 +61,7 @@ Public Class MediaInfo
             .BitrateStr = ""
             .Other = ""
             .FrameRate = Nothing
+            .FrameCount = Nothing
             .Samples = Nothing
             .Duration = Nothing
             .Frequency = Nothing

@@ -47,8 +47,11 @@ Public Module MediaFiles
                                             End Sub))
     End Sub
 
-    ''' <summary>An uncompressed SWF header: the frame size RECT in twips, frame rate and count.</summary>
-    Public Sub Swf(ByVal FilePath As String, ByVal Width As Integer, ByVal Height As Integer, ByVal FrameRate As Byte, ByVal Frames As Short, Optional ByVal Signature As String = "FWS")
+    ''' <summary>
+    ''' An uncompressed SWF header: the frame size RECT in twips, frame rate (whole frames and 256ths)
+    ''' and count.
+    ''' </summary>
+    Public Sub Swf(ByVal FilePath As String, ByVal Width As Integer, ByVal Height As Integer, ByVal FrameRate As Byte, ByVal Frames As Short, Optional ByVal Signature As String = "FWS", Optional ByVal FrameRate256ths As Byte = 0)
         Const FieldBits As Integer = 15
         Dim Bits As New List(Of Integer)
         For Bit As Integer = 4 To 0 Step -1
@@ -66,7 +69,7 @@ Public Module MediaFiles
         File.WriteAllBytes(FilePath, Bytes(Sub(w)
                                                 w.Write(Text.Encoding.ASCII.GetBytes(Signature))
                                                 w.Write(CByte(10)) : w.Write(0) : w.Write(Rect)
-                                                w.Write(CByte(0)) : w.Write(FrameRate) : w.Write(Frames)
+                                                w.Write(FrameRate256ths) : w.Write(FrameRate) : w.Write(Frames)
                                             End Sub))
     End Sub
 

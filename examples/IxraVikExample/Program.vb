@@ -15,14 +15,14 @@ Module Program
         ' I1, I4: MCI audio player and media info
         Dim Audio As New MCI.AudioMCIPlayer With {.Filename = WavFile}
         Console.WriteLine("I1 OpenAudio: " & Audio.OpenAudio(WavFile, Audio.Jako) & ", " & MediaInfo.MediaInfos.FormString & ", " & MediaInfo.MediaInfos.Size & " bytes")
-        Console.WriteLine("I1 PlayAudio from 500 to 2000: " & Audio.PlayAudio(500, 2000) & ", " & Audio.GetPlayingStatus.Trim() & " at " & Audio.PositionInMS)
+        Console.WriteLine("I1 PlayAudio from 500 to 2000: " & Audio.PlayAudio(500, 2000) & ", " & Reply(Audio.GetPlayingStatus) & " at " & Audio.PositionInMS)
         Audio.Pause()
-        Console.WriteLine("I1 Pause: " & Audio.GetPlayingStatus.Trim() & ", ResumePlay: " & Audio.ResumePlay() & ", playing " & Audio.IsDevicePlaying)
+        Console.WriteLine("I1 Pause: " & Reply(Audio.GetPlayingStatus) & ", ResumePlay: " & Audio.ResumePlay() & ", playing " & Audio.IsDevicePlaying)
         Audio.SetPlayerBalance = 3000
         Audio.VolumeLevel = 600
-        Console.WriteLine("I1 balance 3000: left " & Audio.LeftChannelVolume & ", right " & Audio.RightChannelVolume & "; volume " & Audio.VolumeLevel & ", ready " & Audio.IsDeviceReady & ", " & Audio.DeviceName.Trim() & " " & Audio.DeviceVersion.Trim())
+        Console.WriteLine("I1 balance 3000: left " & Audio.LeftChannelVolume & ", right " & Audio.RightChannelVolume & "; volume " & Audio.VolumeLevel & ", ready " & Audio.IsDeviceReady & ", " & Reply(Audio.DeviceName) & " " & Reply(Audio.DeviceVersion))
         Audio.MuteSoundOutput = True
-        Console.WriteLine("I1 muted, audio " & Audio.AudioStatus.Trim() & ", time format " & Audio.GetCurrentTimeFormat.Trim() & ", duration " & Audio.DurationInMS)
+        Console.WriteLine("I1 muted, audio " & Reply(Audio.AudioStatus) & ", time format " & Reply(Audio.GetCurrentTimeFormat) & ", duration " & Audio.DurationInMS)
         Audio.ClosePlayback()
         Console.WriteLine("I1 after close: " & Audio.OpenAudio(Path.Combine(Work, "missing.wav"), "gone") & ", " & MediaInfo.MediaInfos.LastError & " / " & Audio.GetError(261))
         Dim Info As New MCI.MCIMediaInfo
@@ -33,13 +33,13 @@ Module Program
 
         ' I2: MCI video player
         Dim Video As New MCI.VideoMCIPlayer With {.Filename = AviFile}
-        Console.WriteLine("I2 OpenMovie: " & Video.OpenMovie(AviFile, Video.Jako, 0, False) & ", " & MediaInfo.MediaInfos.FormString & ", " & MediaInfo.MediaInfos.Frequency \ 1000 & " fps")
+        Console.WriteLine("I2 OpenMovie: " & Video.OpenMovie(AviFile, Video.Jako, 0, False) & ", " & MediaInfo.MediaInfos.FormString & ", Frequency " & MediaInfo.MediaInfos.Frequency & " (the nominal frame rate, in frames per 1000 s)")
         Console.WriteLine("I2 PlayMovie from 1000: " & Video.PlayMovie(1000) & ", frames " & Video.DurationInFrames)
         Video.MovieWindow(0)
         Video.SetMovieSizeLocation(0, 0, 320, 240)
         Video.RestoreOriginalMovieState()
         Video.RestartMovie()
-        Console.WriteLine("I2 RestartMovie: " & Video.GetPlayingStatus.Trim())
+        Console.WriteLine("I2 RestartMovie: " & Reply(Video.GetPlayingStatus))
         Video.CloseAllPlayback()
 
         ' I3: the CD device (a stand-in disc)
@@ -47,7 +47,7 @@ Module Program
         CD.OpenDevice("d:\Track03.cda")
         Console.WriteLine("I3 PlayCDTrack 3 from 5000: " & CD.PlayCDTrack("d:\Track03.cda", 5000) & ", position " & CD.PositionCDInMS)
         CD.PausePlayback()
-        Console.WriteLine("I3 paused: " & CD.GetPlayingStatus.Trim())
+        Console.WriteLine("I3 paused: " & Reply(CD.GetPlayingStatus))
         CD.ResumePlayback()
         CD.PlayerStop()
 
@@ -70,9 +70,9 @@ Module Program
         Console.WriteLine("I6 unknown file: " & Player.PlayerStart(AviFile & ".txt") & ", " & MediaInfo.MediaInfos.LastError)
         Dim DXInfo As New DXShow.DXMediaInfo
         DXInfo.graphBuilder = CType(New DirectShowLib.FilterGraph, DirectShowLib.IGraphBuilder)
-        DXInfo.graphBuilder.RenderFile(OggFile, Nothing)
+        DXInfo.graphBuilder.RenderFile(WavFile, Nothing)
         DXInfo.mediaPosition = CType(DXInfo.graphBuilder, DirectShowLib.IMediaPosition)
-        DXInfo.GetAudioProperties(OggFile)
+        DXInfo.GetAudioProperties(WavFile)
         Console.WriteLine("I6 GetAudioProperties: " & MediaInfo.MediaInfos.TimeLength)
 
         ' I7: Ogg Vorbis comments, read, edited, saved and read again
@@ -107,5 +107,10 @@ Module Program
         MediaInfo.ResetMediaInfos()
         Console.WriteLine("I10 ResetMediaInfos: " & MediaInfo.MediaInfos.TimeLength & ", " & MediaInfo.MediaInfos.MediaRectangle.Width)
     End Sub
+
+    ''' <summary>An MCI reply as a caller reads it: cut at its NUL and trimmed.</summary>
+    Private Function Reply(ByVal Text As String) As String
+        Return Text.Split(ChrW(0))(0).Trim()
+    End Function
 
 End Module

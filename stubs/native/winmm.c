@@ -1,12 +1,12 @@
 /*
  * Stand-in for the Windows winmm.dll calls IxraVik makes: mciSendStringA with the MCI command
- * strings its players send, mciGetErrorStringA, mciGetDeviceIDA, mciSendCommandA, and the mixer
- * calls (one speakers line with a volume and a mute control, kept while the process runs).
+ * strings its players send, mciGetErrorStringA, mciGetDeviceIDA, and the mixer calls (one
+ * speakers line with a volume and a mute control, kept while the process runs).
  * A device is not rebuilt: nothing is played or shown. Each alias keeps its own state (mode,
  * position running on the clock while "playing", time format, volumes, window), the replies are
- * text as MCI gives them, and lengths, channels, bits and frame sizes come from the WAV or AVI
- * header of the file opened. The cdaudio device is a plain stand-in: a disc of ten 3-minute
- * tracks. Built by gcc into libwinmm.so beside the assemblies that call it.
+ * text as MCI gives them, and lengths, channels, bits, sample rates and frame sizes come from
+ * the WAV or AVI header of the file opened. The cdaudio device is a plain stand-in: a disc of
+ * ten 3-minute tracks. Built by gcc into libwinmm.so beside the assemblies that call it.
  */
 #include <ctype.h>
 #include <stdint.h>
@@ -51,7 +51,7 @@ enum mode { STOPPED, PLAYING, PAUSED };
 
 typedef struct {
     char alias[128], type[32];
-    int id, channels, bits, width, height, audio_left, audio_right, video;
+    int id, channels, bits, rate, width, height, audio_left, audio_right, video;
     int volume, left_volume, right_volume, window[4];
     long long window_handle;
     double length_ms, fps, position_ms, end_ms, started;
@@ -111,7 +111,7 @@ static const unsigned char *find_tag(const unsigned char *data, long size, const
     return NULL;
 }
 
-/* Reads length, channels, bits and frame size from a WAV or AVI file; MCI error code or 0. */
+/* Reads length, channels, bits, sample rate and frame size from a WAV or AVI file; MCI error code or 0. */
 static int read_media(device *d, const char *path, int wave, int avi)
 {
     FILE *file = fopen(path, "rb");
@@ -131,6 +131,7 @@ static int read_media(device *d, const char *path, int wave, int avi)
         if (fmt && chunk && read32(fmt + 16) > 0) {
             d->channels = read16(fmt + 10);
             d->bits = read16(fmt + 22);
+            d->rate = (int)read32(fmt + 12);
             d->length_ms = read32(chunk + 4) * 1000.0 / read32(fmt + 16);
             result = 0;
         }
@@ -146,6 +147,7 @@ static int read_media(device *d, const char *path, int wave, int avi)
                 if (strf) {
                     d->channels = read16(strf + 10);
                     d->bits = read16(strf + 22);
+                    d->rate = (int)read32(strf + 12);
                 }
             }
             result = 0;
@@ -299,10 +301,10 @@ static int status(device *d, char words[][1024], int count, char *reply, size_t 
         if (d->fps <= 0)
             return MCIERR_UNSUPPORTED_FUNCTION;
         snprintf(reply, size, "%.0f", d->fps * 1000);
-    } else if (strcasecmp(item, "bitspersample") == 0 || strcasecmp(item, "channels") == 0) {
+    } else if (strcasecmp(item, "bitspersample") == 0 || strcasecmp(item, "channels") == 0 || strcasecmp(item, "samplespersec") == 0) {
         if (!d->channels)
             return MCIERR_UNSUPPORTED_FUNCTION;
-        snprintf(reply, size, "%d", strcasecmp(item, "channels") == 0 ? d->channels : d->bits);
+        snprintf(reply, size, "%d", strcasecmp(item, "channels") == 0 ? d->channels : strcasecmp(item, "bitspersample") == 0 ? d->bits : d->rate);
     } else {
         return MCIERR_UNRECOGNIZED_KEYWORD;
     }
@@ -471,17 +473,7 @@ int32_t mciGetErrorStringA(int32_t dwError, char *lpstrBuffer, int32_t uLength)
 int64_t mciGetDeviceIDA(const char *lpstrName)
 {
     device *d = lpstrName ? find(lpstrName) : NULL;
-    for (int i = 0; !d && lpstrName && i < device_count; i++)
-        if (strcasecmp(devices[i].type, lpstrName) == 0)
-            d = &devices[i];
     return d ? d->id : 0;
-}
-
-/* Only MCI_SET (choosing the wave output) is taken; there is one output here. */
-int64_t mciSendCommandA(int64_t wDeviceID, int64_t uMessage, int64_t dwParam1, void *dwParam2)
-{
-    (void)wDeviceID; (void)dwParam1; (void)dwParam2;
-    return uMessage == 0x80D ? 0 : MCIERR_UNSUPPORTED_FUNCTION;
 }
 
 /* The mixer: one speakers destination line (component type 4) with a volume control
@@ -500,8 +492,6 @@ typedef struct {
 #define MUTE_TYPE 0x20010002
 static uint32_t mixer_values[2] = {65535, 0};
 
-int32_t mixerGetNumDevs(void) { return 1; }
-
 int32_t mixerOpen(int32_t *phmx, uint32_t uMxId, int32_t dwCallback, int32_t dwInstance, int32_t fdwOpen)
 {
     (void)dwCallback; (void)dwInstance; (void)fdwOpen;
@@ -510,8 +500,6 @@ int32_t mixerOpen(int32_t *phmx, uint32_t uMxId, int32_t dwCallback, int32_t dwI
     *phmx = 1;
     return 0;
 }
-
-int32_t mixerClose(int32_t hmx) { return hmx == 1 ? 0 : 5; }
 
 int32_t mixerGetLineInfoA(int32_t hmxobj, MIXERLINE_HEAD *pmxl, int32_t fdwInfo)
 {

@@ -209,6 +209,7 @@ Public Class OGG
     ''' </summary>
     Private Sub ReadVorbisComment(ByVal br As BinaryReader)
         Dim bytes() As Byte
+        tags.Clear()
         Dim length As Integer = ReadCheckedLength(br, 1)
         ReDim bytes(length - 1)
         bytes = br.ReadBytes(length)
@@ -371,6 +372,9 @@ Public Class OGG
 
             ' prepare
             rawComment = msNewHeader.ToArray()
+            ' The page's CRC goes into header bytes 22-25, computed with those bytes set to 0.
+            Array.Clear(rawComment, 22, 4)
+            BitConverter.GetBytes(OggCrc(rawComment)).CopyTo(rawComment, 22)
 
             ' write to file
             s = New FileStream( m_filename & ".tmp" ,FileMode.Create, FileAccess.ReadWrite, FileShare.None)
@@ -416,6 +420,20 @@ Public Class OGG
         End Try
 
     End Sub
+    ''' <summary>
+    ''' Ogg's CRC-32: polynomial 0x04C11DB7, most significant bit first, initial value 0, no final XOR.
+    ''' </summary>
+    Private Shared Function OggCrc(ByVal page() As Byte) As UInteger
+        Dim crc As UInteger = 0
+        For Each b As Byte In page
+            crc = crc Xor (CUInt(b) << 24)
+            For k As Integer = 0 To 7
+                If (crc And &H80000000UI) <> 0 Then crc = (crc << 1) Xor &H4C11DB7UI Else crc = crc << 1
+            Next
+        Next
+        Return crc
+    End Function
+
     ''' <summary>
     ''' Packs vendor and tags in Vorbis comment layout: Int32 length and UTF-8 vendor, Int32 count,
     ''' then a length and "KEY=value" per value. No framing byte; SaveTag adds it for Vorbis.

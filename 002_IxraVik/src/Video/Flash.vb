@@ -144,9 +144,11 @@ Public Class Flash
         ''' </summary>
         Public Function GetHeaderData(ByVal filename As String) As Boolean
             On Error Resume Next
-            ' Both values are reset here so the same reader can be reused for another file.
+            ' These values are reset here so the same reader can be reused for another file.
             currentIndex = 0
             mbErrorSignature = False
+            mIsCompressed = False
+            data = Nothing
             Dim fstream As IO.FileStream = IO.File.OpenRead(filename)
             ReDim data(fstream.Length - 1)
             fstream.Read(data, 0, data.Length)
@@ -205,9 +207,9 @@ Public Class Flash
             ' Skip the bytes of no concern to us
             Dim bLow As Byte = GetNextByte()
             Dim bHi As Byte = GetNextByte()
-            ' CInt rounds to the nearest value, with ties going to even. For example, bHi 24 with
-            ' bLow 60 gives 24.6, which rounds to 25.
-            MediaInfo.MediaInfos.FrameRate = CInt(bHi + (bLow / 100))
+            ' CInt rounds to the nearest value, with ties going to even. For example, bHi 23 with
+            ' bLow 250 gives 23.98, which rounds to 24.
+            MediaInfo.MediaInfos.FrameRate = CInt(bHi + (bLow / 256))
         End Sub
 
         ' Get the movie frame count from the movie header
