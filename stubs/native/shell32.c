@@ -403,7 +403,7 @@ intptr_t SHGetFileInfoW(const uint16_t *pszPath, uint32_t dwFileAttributes, SHFI
     char *path = utf8_of(pszPath, NULL), type[80];
     const char *dot = strrchr(base_name(path), '.');
     static locale_t unicode;
-    int folder;
+    int folder, extension = 0;
     (void)cbFileInfo;
     if (uFlags & SHGFI_USEFILEATTRIBUTES) {
         folder = (dwFileAttributes & FILE_ATTRIBUTE_DIRECTORY) != 0;
@@ -417,6 +417,7 @@ intptr_t SHGetFileInfoW(const uint16_t *pszPath, uint32_t dwFileAttributes, SHFI
         snprintf(type, sizeof type, "File folder");
     } else if (dot && dot[1]) {
         snprintf(type, sizeof type, "%s File", dot + 1);
+        extension = 1;
     } else {
         snprintf(type, sizeof type, "File");
     }
@@ -428,7 +429,7 @@ intptr_t SHGetFileInfoW(const uint16_t *pszPath, uint32_t dwFileAttributes, SHFI
         /* The extension is upper-cased by character, in Unicode's case mapping. */
         if (!unicode)
             unicode = newlocale(LC_CTYPE_MASK, "C.UTF-8", (locale_t)0);
-        for (int i = 0; !folder && dot && dot[1] && psfi->szTypeName[i] && psfi->szTypeName[i] != ' '; i++)
+        for (int i = 0; extension && psfi->szTypeName[i] && psfi->szTypeName[i] != ' '; i++)
             psfi->szTypeName[i] = (uint16_t)(unicode ? towupper_l(psfi->szTypeName[i], unicode) : towupper(psfi->szTypeName[i]));
     }
     free(path);
