@@ -71,7 +71,7 @@ Public Class Reg
     Private Declare Function RegEnumKey Lib "advapi32.dll" Alias "RegEnumKeyA" (ByVal hKey As Integer, ByVal dwIndex As Integer, ByVal lpName As String, ByVal cbName As Integer) As Integer
     Private Declare Function RegEnumValue Lib "advapi32.dll" Alias "RegEnumValueA" (ByVal hKey As Integer, ByVal dwIndex As Integer, ByVal lpValueName As String, ByRef lpcbValueName As Integer, ByVal lpReserved As Integer, ByVal lpType As Integer, ByVal lpData As Integer, ByVal lpcbData As Integer) As Integer
 
-    Private Declare Function RegQueryInfoKey Lib "advapi32.dll" Alias "RegQueryInfoKeyA" (ByVal hKey As Integer, ByVal lpClass As String, ByRef lpcbClass As Integer, ByVal lpReserved As Integer, ByRef lpcSubKeys As Integer, ByRef lpcbMaxSubKeyLen As Integer, ByRef lpcbMaxClassLen As Integer, ByRef lpcValues As Integer, ByRef lpcbMaxValueNameLen As Integer, ByRef lpcbMaxValueLen As Integer, ByRef lpcbSecurityDescriptor As Integer, ByRef lpftLastWriteTime As Integer) As Integer
+    Private Declare Function RegQueryInfoKey Lib "advapi32.dll" Alias "RegQueryInfoKeyA" (ByVal hKey As Integer, ByVal lpClass As String, ByRef lpcbClass As Integer, ByVal lpReserved As Integer, ByRef lpcSubKeys As Integer, ByRef lpcbMaxSubKeyLen As Integer, ByRef lpcbMaxClassLen As Integer, ByRef lpcValues As Integer, ByRef lpcbMaxValueNameLen As Integer, ByRef lpcbMaxValueLen As Integer, ByRef lpcbSecurityDescriptor As Integer, ByRef lpftLastWriteTime As Long) As Integer
     Private Declare Function RegDeleteKey Lib "advapi32.dll" Alias "RegDeleteKeyA" (ByVal hKey As Integer, ByVal lpSubKey As String) As Integer
     Private Declare Function RegDeleteValue Lib "advapi32.dll" Alias "RegDeleteValueA" (ByVal hKey As Integer, ByVal lpValueName As String) As Integer
 
@@ -161,6 +161,7 @@ Public Class Reg
         If Key3.Name IsNot Nothing Then
             CreateKey = True
         End If
+        Key3.Close()
         Return CreateKey
     End Function
     ''' <summary>
@@ -195,11 +196,12 @@ Public Class Reg
     End Sub
     ''' <summary>
     ''' OpenSubKey returns Nothing for a missing key. The DeleteValue call on it then raises, and
-    ''' that error is swallowed.
+    ''' that error is swallowed: True only when the value was deleted.
     ''' </summary>
     Public Shared Function DeleteValue(ByRef UsePreset As Boolean, ByVal KeyName As String, ByVal ValueName As String) As Boolean
         On Error Resume Next
         Dim FullPath As String
+        Dim Key As RegistryKey = Nothing
         FullPath = ""
         If (UsePreset) Then
             FullPath = "SOFTWARE\Ixvonix Software\" & Helper.SoftName & "\" & KeyName
@@ -208,18 +210,21 @@ Public Class Reg
         End If
         Select Case m_RootKey
             Case ERegRoot.eRegRoot_HKeyClassesRoot
-                My.Computer.Registry.ClassesRoot.OpenSubKey(FullPath, True).DeleteValue(ValueName)
+                Key = My.Computer.Registry.ClassesRoot.OpenSubKey(FullPath, True)
             Case ERegRoot.eRegRoot_HKeyCurrentConfig
-                My.Computer.Registry.CurrentConfig.OpenSubKey(FullPath, True).DeleteValue(ValueName)
+                Key = My.Computer.Registry.CurrentConfig.OpenSubKey(FullPath, True)
             Case ERegRoot.eRegRoot_HKeyCurrentUser
-                My.Computer.Registry.CurrentUser.OpenSubKey(FullPath, True).DeleteValue(ValueName)
+                Key = My.Computer.Registry.CurrentUser.OpenSubKey(FullPath, True)
             Case ERegRoot.eRegRoot_HKeyDynData
-                My.Computer.Registry.DynData.OpenSubKey(FullPath, True).DeleteValue(ValueName)
+                Key = My.Computer.Registry.DynData.OpenSubKey(FullPath, True)
             Case ERegRoot.eRegRoot_HKeyLocalMachine
-                My.Computer.Registry.LocalMachine.OpenSubKey(FullPath, True).DeleteValue(ValueName)
+                Key = My.Computer.Registry.LocalMachine.OpenSubKey(FullPath, True)
             Case ERegRoot.eRegRoot_HKeyUsers
-                My.Computer.Registry.Users.OpenSubKey(FullPath, True).DeleteValue(ValueName)
+                Key = My.Computer.Registry.Users.OpenSubKey(FullPath, True)
         End Select
+        Key.DeleteValue(ValueName)
+        DeleteValue = (Err.Number = 0)
+        Key.Close()
 
     End Function
 
@@ -361,6 +366,7 @@ Public Class Reg
         ' When the key is missing, KeyToChange is Nothing and this call raises. The error is
         ' skipped, RetVal stays Nothing, and DefaultValue is returned.
         RetVal = KeyToChange.GetValue(ValueName)
+        KeyToChange.Close()
 
         If RetVal Is Nothing Then
             RetVal = DefaultValue
@@ -397,6 +403,7 @@ Public Class Reg
         ' The registry kind is inferred from the .NET type of Value. An Integer becomes a DWORD
         ' and a String becomes REG_SZ.
         KeyToChange.SetValue(ValueName, Value)
+        KeyToChange.Close()
 
     End Sub
     ''' <summary>
@@ -414,6 +421,7 @@ Public Class Reg
         If KeyType = ERegRoot.eRegRoot_HKeyCurrentUser Then
             RegKey = Registry.CurrentUser.OpenSubKey(KeyName, True)
             If RegKey IsNot Nothing Then
+                RegKey.Close()
                 KeyExists = True
                 Exit Function
             Else
@@ -424,6 +432,7 @@ Public Class Reg
         If KeyType = ERegRoot.eRegRoot_HKeyLocalMachine Then
             RegKey = Registry.LocalMachine.OpenSubKey(KeyName, True)
             If RegKey IsNot Nothing Then
+                RegKey.Close()
                 KeyExists = True
                 Exit Function
             Else
@@ -435,6 +444,7 @@ Public Class Reg
         If KeyType = ERegRoot.eRegRoot_HKeyClassesRoot Then
             RegKey = Registry.ClassesRoot.OpenSubKey(KeyName, True)
             If RegKey IsNot Nothing Then
+                RegKey.Close()
                 KeyExists = True
             Else
                 KeyExists = False
@@ -482,7 +492,8 @@ Public Class Reg
     ''' <summary>
     ''' Writes four keys under classes root. The extension key points to a ProgID made of the
     ''' assembly name plus the extension: "Editor" with ".edx" gives "Editor.edx". The ProgID then
-    ''' holds the description, the icon and the open command. Errors are swallowed.
+    ''' holds the description, the icon and the open command. Errors are swallowed: True only when
+    ''' every key was written.
     ''' </summary>
     Public Shared Function AssociateFile(ByVal Extension As String, ByRef Description As String, ByRef Icon As String) As Boolean
         On Error Resume Next
@@ -521,6 +532,7 @@ Public Class Reg
 
         Key.SetValue("", CommandLine)
         Key.Close()
+        ERG = (Err.Number = 0)
         Return ERG
     End Function
 

@@ -29,14 +29,13 @@ Module Program
         count = Reg.GetAllValueNames(key, names)
         Console.WriteLine("V3 GetAllValueNames: " & count & If(count > 0, " " & String.Join(", ", names, 1, count), ""))
 
-        Reg.DeleteValue(False, key, "Size")
-        Console.WriteLine("V2 after DeleteValue, Size: " & Reg.GetValueOtherKeys(key, "Size", "gone"))
+        Console.WriteLine("V2 DeleteValue: " & Reg.DeleteValue(False, key, "Size") & ", then Size: " & Reg.GetValueOtherKeys(key, "Size", "gone"))
         Reg.DeleteKey(False, key & "\First")
         Reg.DeleteKey(False, key & "\Second")
         Console.WriteLine("V2 after DeleteKey, subkeys: " & Reg.GetAllSubKeys(key, names))
 
         ' V4: file association under HKCR
-        Reg.AssociateFile(".vbxex", "ValraBex example", "")
+        Console.WriteLine("V4 AssociateFile: " & Reg.AssociateFile(".vbxex", "ValraBex example", ""))
         Reg.RootKey = Reg.ERegRoot.eRegRoot_HKeyClassesRoot
         Dim progId As String = Reg.GetValueOtherKeys(".vbxex", "")
         Console.WriteLine("V4 .vbxex: " & progId)

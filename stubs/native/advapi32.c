@@ -185,7 +185,7 @@ static int32_t longest(char **names, int count)
 
 int32_t RegQueryInfoKeyA(int32_t hKey, char *lpClass, int32_t *lpcbClass, int32_t lpReserved, int32_t *lpcSubKeys,
                          int32_t *lpcbMaxSubKeyLen, int32_t *lpcbMaxClassLen, int32_t *lpcValues, int32_t *lpcbMaxValueNameLen,
-                         int32_t *lpcbMaxValueLen, int32_t *lpcbSecurityDescriptor, int32_t *lpftLastWriteTime)
+                         int32_t *lpcbMaxValueLen, int32_t *lpcbSecurityDescriptor, int64_t *lpftLastWriteTime)
 {
     char **keys, **values;
     int key_count = names_of(hKey, "GetSubKeyNames", &keys), value_count;
