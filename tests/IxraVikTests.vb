@@ -60,13 +60,18 @@ Public Class IxraVikTests
         Dim Player As New MCI.AudioMCIPlayer With {.Filename = Wav}
         Assert.True(Player.OpenAudio(Wav, Player.Jako))
         Assert.Equal(5000, MediaInfo.MediaInfos.Duration)
-        Assert.Equal("WAV - Bitrate: 16 Channel: Stereo Frequency: 8000 Time: 00:00:05", MediaInfo.MediaInfos.FormString)
+        Assert.Equal("WAV - Bitrate: 256000 Channel: Stereo Frequency: 8000 Time: 00:00:05", MediaInfo.MediaInfos.FormString)
         Assert.Equal(New FileInfo(Wav).Length, MediaInfo.MediaInfos.Size)
         Assert.False(Player.PlayAudio(9000))
         Assert.Equal("The value is outside the range this device accepts.", MediaInfo.MediaInfos.LastError)
         Assert.True(Player.PlayAudio(1000, 4000))
         Assert.True(Player.IsDevicePlaying)
         Assert.InRange(Player.PositionInMS, 1000, 3999)
+        Assert.True(Player.PlayAudio(EndWithMillisec:=4500))
+        ' Opened under another alias only for its info, the file is closed again; the player's own stays.
+        Assert.True(Player.OpenAudio(Wav, "info"))
+        Assert.True(Player.OpenAudio(Wav, "info"))
+        Assert.True(Player.IsDevicePlaying)
         Player.Pause()
         Assert.StartsWith("paused", Player.GetPlayingStatus)
         Assert.True(Player.ResumePlay())
@@ -85,7 +90,7 @@ Public Class IxraVikTests
         Dim Wav As String = WavFile(5000)
         Dim Player As New MCI.AudioMCIPlayer With {.Filename = Wav}
         Player.OpenAudio(Wav, Player.Jako)
-        For Each Case1 As Integer() In {New Integer() {3000, 700, 300}, New Integer() {-2500, 250, 750}, New Integer() {0, 1000, 1000}, New Integer() {5, 1000, 0}}
+        For Each Case1 As Integer() In {New Integer() {3000, 700, 1000}, New Integer() {-2500, 1000, 750}, New Integer() {0, 1000, 1000}, New Integer() {10, 999, 1000}}
             Player.SetPlayerBalance = Case1(0)
             Assert.Equal({Case1(1), Case1(2)}, {Player.LeftChannelVolume, Player.RightChannelVolume})
         Next
@@ -112,14 +117,24 @@ Public Class IxraVikTests
         Threading.Thread.Sleep(700)
         Assert.False(Player.IsDevicePlaying)
         Assert.Equal(1400, Player.PositionInMS)
+        Assert.True(Player.PlayMovie(EndWithMillisec:=2000))
         Assert.True(Player.PlayMovie(1000))
         Assert.Equal(3135, Player.DurationInFrames)
         Player.SetMovieSizeLocation(0, 0, 320, 240)
         Player.RestartMovie()
         Assert.True(Player.IsDevicePlaying)
         Assert.InRange(Player.PositionInMS, 0, 100)
+        Assert.True(Player.OpenMovie(Avi, "info", 0, False))
+        Assert.True(Player.OpenMovie(Avi, "info", 0, False))
+        Assert.True(Player.IsDevicePlaying)
         Player.CloseAllPlayback()
         Assert.False(Player.OpenMovie(Path.Combine(Work, "missing.avi"), "gone", 0, False))
+        ' In a window the movie is opened under the player's own alias, whatever alias is given.
+        Dim InWindow As New MCI.VideoMCIPlayer With {.Filename = Avi}
+        Assert.True(InWindow.OpenMovie(Avi, "caller", 0, True))
+        Assert.Equal(125400, MediaInfo.MediaInfos.Duration)
+        Assert.True(InWindow.PlayMovie())
+        InWindow.CloseAllPlayback()
     End Sub
 
     <Fact>
@@ -147,7 +162,7 @@ Public Class IxraVikTests
         Info.GetAudioInfo("info", Wav)
         Assert.Equal(3700, MediaInfo.MediaInfos.Duration)
         Assert.Equal(22050, MediaInfo.MediaInfos.Frequency)
-        Assert.Equal("WAV - Bitrate: 8 Channel: Mono Frequency: 22050 Time: 00:00:04", MediaInfo.MediaInfos.FormString)
+        Assert.Equal("WAV - Bitrate: 176400 Channel: Mono Frequency: 22050 Time: 00:00:04", MediaInfo.MediaInfos.FormString)
         Info.ClosePlaybackAlias("info")
         Assert.False(Info.OpenAudio("text", Path.Combine(Work, "missing.wav")))
     End Sub
@@ -160,8 +175,13 @@ Public Class IxraVikTests
         Assert.True(Mixer.GetMute())
         Mixer.SetMute(False)
         Assert.False(Mixer.GetMute())
-        Mixer.SetVolume(100)
-        Assert.Equal(65535, Mixer.GetVolume())
+        ' Each call gives its mixer handle back, so calls go on working.
+        For Round As Integer = 1 To 10
+            Mixer.SetVolume(100)
+            Mixer.SetMute(False)
+            Assert.False(Mixer.GetMute())
+            Assert.Equal(65535, Mixer.GetVolume())
+        Next
     End Sub
 
     <Fact>
@@ -181,6 +201,8 @@ Public Class IxraVikTests
             Assert.Equal("WAV - Time: 00:00:05", MediaInfo.MediaInfos.FormString)
             Assert.Equal(3000, Player.PositionInMS)
             Player.PlayerPause()
+            Assert.True(Player.PlayerResume())
+            Player.PlayerPause()
             Player.PositionInMS = 2500
             Assert.Equal(2000, Player.PositionInMS)
             Assert.Equal(-2000, Player.SetPlayerBalance)
@@ -193,6 +215,9 @@ Public Class IxraVikTests
             Player.ToggleMute()
             Assert.Equal(DXShow.DXShowAudioPlaybackShared.VolumeFull, Player.currentVolume)
             Player.PlayerStop()
+            Assert.False(Player.PlayerResume())
+            Assert.False(New DXShow.AudioPlayback With {.mediaControl = New FilterGraph}.PlayerResume())
+            Assert.Equal("No file has been rendered in this filter graph.", MediaInfo.MediaInfos.LastError)
             Assert.False(Player.PlayerStart(Path.Combine(Work, "missing.wav")))
             File.WriteAllText(Path.Combine(Work, "notes.txt"), "text")
             Assert.False(Player.PlayerStart(Path.Combine(Work, "notes.txt")))
@@ -212,6 +237,8 @@ Public Class IxraVikTests
         Info.GetAudioProperties("tone.wav")
         Assert.Equal(8000, MediaInfo.MediaInfos.Duration)
         Assert.Equal("00:00:08", MediaInfo.MediaInfos.TimeLength)
+        ' With no sound card here, the list is empty and nothing is taken from it.
+        Call New DXShow.Devices().GetSoundCards()
     End Sub
 
     <Fact>
@@ -263,6 +290,7 @@ Public Class IxraVikTests
         Dim Plain As String = Path.Combine(Work, "plain.ogg")
         File.WriteAllText(Plain, "not an ogg file at all")
         Assert.False(New Global.IxraVik.Audio.OGG().GetFileInformation(Plain, True))
+        File.WriteAllText(Plain, "the reader has let the file go")
         Dim Ogg As String = OggFile("vendor", 128000, "TITLE=a=b", "no equals sign")
         Dim WithoutTags As New Global.IxraVik.Audio.OGG
         Assert.True(WithoutTags.GetFileInformation(Ogg))
@@ -322,10 +350,11 @@ Public Class IxraVikTests
         MediaFiles.Mp3(Tagged, True)
         Dim Tags As New Global.IxraVik.Audio.MP3
         Tags.SetID3v1Tag(Mp3)
+        Tags.SetID3v1Tag(Mp3)
         Tags.SetID3v1Tag(Tagged)
         Tags.GetID3v1Tag(Mp3)
-        Assert.Equal(1003, New FileInfo(Mp3).Length)
-        Assert.EndsWith("TAG", File.ReadAllText(Mp3))
+        Assert.Equal(1128, New FileInfo(Mp3).Length)
+        Assert.Equal("TAG", File.ReadAllText(Mp3).Substring(1000, 3))
         Assert.Equal(1128, New FileInfo(Tagged).Length)
     End Sub
 

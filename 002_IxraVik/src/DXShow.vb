@@ -34,9 +34,10 @@ Public Class DXShow
             Dim hr As Integer = mediaControl.Run
 
             If hr < 0 Then
-                MediaInfo.MediaInfos.LastError = ""
+                MediaInfo.MediaInfos.LastError = DsError.GetErrorText(hr)
             Else
-
+                ' With no graph, Run raised and was skipped: that is no resume either.
+                Return Err.Number = 0
             End If
         End Function
 
@@ -161,6 +162,7 @@ Public Class DXShow
             If hr < 0 Then
                 MediaInfo.MediaInfos.LastError = DsError.GetErrorText(hr) 'Get the text for the error
                 RaiseEvent Connection(MediaInfo.ConnectionTypes.VideoRenderer, 15, 0, 0, MediaInfo.MediaInfos.LastError, 0)
+                System.Runtime.InteropServices.Marshal.ReleaseComObject(graphBuilder)
                 graphBuilder = Nothing
                 Return False
             Else
@@ -324,8 +326,9 @@ Public Class DXShow
     Public Class Devices
         Public Sub GetSoundCards()
 
-            Dim devices() As DsDevice = DsDevice.GetDevicesOfCat(FilterCategory.VideoInputDevice)
-            Dim tempDevice As DsDevice = devices(0)
+            Dim devices() As DsDevice = DsDevice.GetDevicesOfCat(FilterCategory.AudioRendererCategory)
+            Dim tempDevice As DsDevice = Nothing
+            If devices.Length > 0 Then tempDevice = devices(0)
 
         End Sub
     End Class

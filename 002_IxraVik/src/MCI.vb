@@ -344,22 +344,23 @@ Public Class MCI
 
                 Dim rightLevel As Integer
                 Dim leftLevel As Integer
-                ' Positive values move the level toward the right channel, negative toward the
-                ' left, on the 0 to 1000 channel scale. 3000 gives left 700 and right 300. -2500
-                ' gives left 250 and right 750. 0 gives both 1000.
+                ' Positive values move the level toward the right channel by lowering the left,
+                ' negative toward the left by lowering the right, on the 0 to 1000 channel scale.
+                ' 3000 gives left 700 and right 1000. -2500 gives left 1000 and right 750. 0 gives
+                ' both 1000.
                 Select Case Value
                     Case Is = 0
                         LeftChannelVolume = 1000
                         RightChannelVolume = 1000
                     Case Is > 0
                         ' Assigning the Double quotient to Integer rounds it, so values from 1 to
-                        ' 5 give a right level of 0.
+                        ' 5 leave both channels at 1000.
                         rightLevel = Math.Abs(Value) / 10
                         LeftChannelVolume = 1000 - rightLevel
-                        RightChannelVolume = rightLevel
+                        RightChannelVolume = 1000
                     Case Is < 0
                         leftLevel = Math.Abs(Value) / 10
-                        LeftChannelVolume = leftLevel
+                        LeftChannelVolume = 1000
                         RightChannelVolume = 1000 - leftLevel
                 End Select
             End Set
@@ -485,9 +486,9 @@ Public Class MCI
             AudInfo = Nothing
 
 
-            ' If the file was opened under a different alias, the device under Jako is closed and
-            ' Jako is cleared.
-            If Aliaso <> Jako Then ClosePlayback()
+            ' If the file was opened under a different alias, only its info was wanted, so that
+            ' device is closed again; Jako and its device are left as they are.
+            If Aliaso <> Jako Then ClosePlaybackAlias(Aliaso)
 
             ' A handler for ID 2 can write a balance into the ByRef Data2. Any nonzero value is
             ' applied through SetPlayerBalance.
@@ -510,7 +511,7 @@ Public Class MCI
                 iReturn = mciSendString("set " & Me.Jako & " time format ms", "", 0, 0)
                 ' play from position in milliseconds - appropriate for internal labels
                 If EndWithMillisec > -1 Then
-                    iReturn = mciSendString("play " & Me.Jako & " from " & SeekTo & " to " & EndWithMillisec, "", 0, 0)
+                    iReturn = mciSendString("play " & Me.Jako & IIf(SeekTo > -1, " from " & SeekTo, "") & " to " & EndWithMillisec, "", 0, 0)
                 Else
                     iReturn = mciSendString("play " & Me.Jako & " from " & SeekTo, "", 0, 0)
                 End If
@@ -585,8 +586,10 @@ Public Class MCI
             Dim ShortPath As String = sb.ToString
 
             ' Here the device is opened under Jako, with hWnd as parent and "style child", so the
-            ' video draws inside that window. Otherwise it is opened under the caller's alias.
+            ' video draws inside that window, and its info is read from Jako. Otherwise it is
+            ' opened under the caller's alias.
             If InWindow Then
+                Aliaso = Me.Jako
                 Select Case LCase(System.IO.Path.GetExtension(FileToOpen)) 'cannot use the same alias
                     Case ".avi"
                         iReturn = mciSendString("open """ & ShortPath & """ type avivideo alias " & Me.Jako & " parent " & hWnd & " style child ", "", 0, 0)
@@ -618,8 +621,9 @@ Public Class MCI
             ' gives "00:00:02".
             MediaInfo.MediaInfos.TimeLength = TimeSpan.FromSeconds(Math.Round(MediaInfo.MediaInfos.Duration / 1000)).ToString
 
-            iReturn = mciSendString("status " & Aliaso & " speed", sReturn, 128, 0)
-            MediaInfo.MediaInfos.FrameRate = Val(sReturn)
+            ' MCI gives the frame rate in frames per 1000 s: 25000 is 25 frames a second.
+            iReturn = mciSendString("status " & Aliaso & " frame rate", sReturn, 128, 0)
+            MediaInfo.MediaInfos.FrameRate = Val(sReturn) / 1000
 
             iReturn = mciSendString("status " & Aliaso & " nominal frame rate wait", sReturn, 128, 0)
             MediaInfo.MediaInfos.Frequency = Val(sReturn)
@@ -636,7 +640,7 @@ Public Class MCI
             ' if we are looking for simple info, then pretty much the opening of the file is probably just for info and then
             ' closing it.  Not always mind you, but to not run of out of the alias numbers with so 100 medias on screen, then lets 
             ' close and move on.
-            If Aliaso <> Me.Jako Then ClosePlayback()
+            If Aliaso <> Me.Jako Then ClosePlaybackAlias(Aliaso)
 
             RaiseEvent Connection(2, 0, PlayBal)
             If PlayBal <> 0 Then SetPlayerBalance = PlayBal
@@ -654,7 +658,7 @@ Public Class MCI
                 iReturn = mciSendString("set " & Me.Jako & " time format ms", "", 0, 0)
                 ' play from position in milliseconds - appropriate for internal labels
                 If EndWithMillisec > -1 Then
-                    iReturn = mciSendString("play " & Me.Jako & " from " & SeekTo & " to " & EndWithMillisec, "", 0, 0)
+                    iReturn = mciSendString("play " & Me.Jako & IIf(SeekTo > -1, " from " & SeekTo, "") & " to " & EndWithMillisec, "", 0, 0)
                 Else
                     iReturn = mciSendString("play " & Me.Jako & " from " & SeekTo, "", 0, 0)
                 End If
@@ -932,8 +936,8 @@ Public Class MCI
             iReturn = mciSendString("set " & Aliaso & " time format ms", "", 0, 0) 'ms , frames, smpte 24,25,30,30 Drop, tmsf
             iReturn = mciSendString("status " & Aliaso & " length", sReturn, 128, 0)
             MediaInfo.MediaInfos.Duration = Val(sReturn)
-            iReturn = mciSendString("status " & Aliaso & " bitspersample", sReturn, 128, 0)
-            MediaInfo.MediaInfos.Bitrate = Val(sReturn)
+            iReturn = mciSendString("status " & Aliaso & " bytespersec", sReturn, 128, 0)
+            MediaInfo.MediaInfos.Bitrate = Val(sReturn) * 8
             MediaInfo.MediaInfos.BitrateStr = CStr(MediaInfo.MediaInfos.Bitrate)
             iReturn = mciSendString("status " & Aliaso & " channels", sReturn, 128, 0)
             ' Channel counts other than 0, 1 or 2 leave StereoMode as ResetMediaInfos left it.

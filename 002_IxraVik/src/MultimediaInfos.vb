@@ -82,8 +82,8 @@ Public Class MediaInfo
     End Sub
 End Class
 ''' <summary>
-''' Reads and sets the speaker destination line through winmm. Every public call opens mixer 0 and
-''' stores the handle in CurrentMixer.
+''' Reads and sets the speaker destination line through winmm. Every public call opens mixer 0,
+''' stores the handle in CurrentMixer and closes it again before it returns.
 ''' </summary>
 Public Class Mixer
     '*** Mixer API Declarations... ***
@@ -265,6 +265,7 @@ Public Class Mixer
             GetVolume = MixelLineData(CurrentMixer, 0, MIXERCONTROL_CONTROLTYPE_VOLUME, TempMixerControl)
         Else
         End If
+        mixerClose(CurrentMixer)
     End Function
 
     Public Shared Function GetMute() As Boolean
@@ -278,6 +279,7 @@ Public Class Mixer
             GetMute = CBool(-MixelLineData(CurrentMixer, 0, MIXERCONTROL_CONTROLTYPE_MUTE, TempMixerControl))
         Else
         End If
+        mixerClose(CurrentMixer)
     End Function
     ''' <summary>
     ''' Level is a percentage scaled against lMaximum only, so 0 maps to 0. With lMaximum 65535 and
@@ -289,8 +291,10 @@ Public Class Mixer
         If mixerOpen(CurrentMixer, 0, 0, 0, 0) Then
             Exit Sub
         End If
-        GetMixerControl(CurrentMixer, MIXERLINE_COMPONENTTYPE_DST_SPEAKERS, MIXERCONTROL_CONTROLTYPE_VOLUME, TempMixerControl)
-        SetMixerVolume(CurrentMixer, TempMixerControl, TempMixerControl.lMaximum * (Level / 100))
+        If GetMixerControl(CurrentMixer, MIXERLINE_COMPONENTTYPE_DST_SPEAKERS, MIXERCONTROL_CONTROLTYPE_VOLUME, TempMixerControl) Then
+            SetMixerVolume(CurrentMixer, TempMixerControl, TempMixerControl.lMaximum * (Level / 100))
+        End If
+        mixerClose(CurrentMixer)
     End Sub
     Public Shared Sub SetMute(ByVal boolMute As Boolean)
         On Error Resume Next
@@ -299,11 +303,13 @@ Public Class Mixer
         If mixerOpen(CurrentMixer, 0, 0, 0, 0) Then
             Exit Sub
         End If
-        GetMixerControl(CurrentMixer, MIXERLINE_COMPONENTTYPE_DST_SPEAKERS, MIXERCONTROL_CONTROLTYPE_MUTE, TempMixerControl)
-        Dim Mute As Integer
-        ' Mute is written as an unsigned 1 or 0 through the same path used for volume.
-        If boolMute = True Then Mute = 1 Else Mute = 0
-        SetMixerVolume(CurrentMixer, TempMixerControl, Mute)
+        If GetMixerControl(CurrentMixer, MIXERLINE_COMPONENTTYPE_DST_SPEAKERS, MIXERCONTROL_CONTROLTYPE_MUTE, TempMixerControl) Then
+            Dim Mute As Integer
+            ' Mute is written as an unsigned 1 or 0 through the same path used for volume.
+            If boolMute = True Then Mute = 1 Else Mute = 0
+            SetMixerVolume(CurrentMixer, TempMixerControl, Mute)
+        End If
+        mixerClose(CurrentMixer)
     End Sub
 
     ''' <summary>
@@ -395,7 +401,7 @@ Public Class Mixer
 
     ''' <summary>
     ''' Reads the current value of ctrlType on the speakers line and overwrites mxc with the control
-    ''' it finds. Returns the first channel's DWORD, or 0 if the line lookup fails.
+    ''' it finds. Returns the first channel's DWORD, or 0 if the line lookup or the read fails.
     ''' </summary>
     Private Shared Function MixelLineData(ByVal CurrentMixer As Integer, ByVal componentType As Integer, ByVal ctrlType As Integer, ByRef mxc As MIXERCONTROL) As Integer
         On Error Resume Next
@@ -447,7 +453,7 @@ Public Class Mixer
             lRtn = mixerGetControlDetailsA(CurrentMixer, mxcd, MIXER_GETCONTROLDETAILSF_VALUE)
             ' The value is copied out of the buffer here so the buffer can be freed on the next
             ' line.
-            cVolume = System.Runtime.InteropServices.Marshal.PtrToStructure(mxcd.paDetails, GetType(MIXERCONTROLDETAILS_UNSIGNED))
+            If lRtn = MMSYSERR_NOERROR Then cVolume = System.Runtime.InteropServices.Marshal.PtrToStructure(mxcd.paDetails, GetType(MIXERCONTROLDETAILS_UNSIGNED))
             System.Runtime.InteropServices.Marshal.FreeCoTaskMem(mxcd.paDetails)
             MixelLineData = cVolume.dwValue
         Else

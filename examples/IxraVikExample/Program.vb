@@ -28,12 +28,12 @@ Module Program
         Dim Info As New MCI.MCIMediaInfo
         Console.WriteLine("I4 OpenAudio: " & Info.OpenAudio("info", WavFile))
         Info.GetAudioInfo("info", WavFile)
-        Console.WriteLine("I4 GetAudioInfo: " & MediaInfo.MediaInfos.Duration & " ms, " & MediaInfo.MediaInfos.Bitrate & " bits, " & MediaInfo.MediaInfos.StereoMode & ", " & MediaInfo.MediaInfos.TimeLength)
+        Console.WriteLine("I4 GetAudioInfo: " & MediaInfo.MediaInfos.Duration & " ms, " & MediaInfo.MediaInfos.Bitrate & " bit/s, " & MediaInfo.MediaInfos.StereoMode & ", " & MediaInfo.MediaInfos.TimeLength)
         Info.ClosePlaybackAlias("info")
 
         ' I2: MCI video player
         Dim Video As New MCI.VideoMCIPlayer With {.Filename = AviFile}
-        Console.WriteLine("I2 OpenMovie: " & Video.OpenMovie(AviFile, Video.Jako, 0, False) & ", " & MediaInfo.MediaInfos.FormString & ", Frequency " & MediaInfo.MediaInfos.Frequency & " (the nominal frame rate, in frames per 1000 s)")
+        Console.WriteLine("I2 OpenMovie: " & Video.OpenMovie(AviFile, Video.Jako, 0, False) & ", " & MediaInfo.MediaInfos.FormString & ", " & MediaInfo.MediaInfos.FrameRate & " fps, Frequency " & MediaInfo.MediaInfos.Frequency & " (the nominal frame rate, in frames per 1000 s)")
         Console.WriteLine("I2 PlayMovie from 1000: " & Video.PlayMovie(1000) & ", frames " & Video.DurationInFrames)
         Video.MovieWindow(0)
         Video.SetMovieSizeLocation(0, 0, 320, 240)
@@ -65,6 +65,8 @@ Module Program
         Dim Player As New DXShow.AudioPlayback
         Dim OggFile As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "tone.ogg")
         Console.WriteLine("I6 PlayerStart: " & Player.PlayerStart(WavFile, 1000) & ", " & MediaInfo.MediaInfos.FormString & ", at " & Player.PositionInMS & ", balance " & Player.SetPlayerBalance)
+        Player.PlayerPause()
+        Console.WriteLine("I6 PlayerPause, PlayerResume: " & Player.PlayerResume())
         Console.WriteLine("I6 ModifyRate +0.25: " & Player.ModifyRate(0.25) & " rate " & Player.currentPlaybackRate & ", SetRate 0: " & Hex(Player.SetRate(0)) & ", ToggleMute: " & Player.ToggleMute() & " volume " & Player.currentVolume)
         Player.PlayerStop()
         Console.WriteLine("I6 unknown file: " & Player.PlayerStart(AviFile & ".txt") & ", " & MediaInfo.MediaInfos.LastError)
@@ -94,8 +96,9 @@ Module Program
         MediaFiles.Mp3(Mp3File, False)
         Dim Mp3 As New Global.IxraVik.Audio.MP3
         Mp3.SetID3v1Tag(Mp3File)
+        Mp3.SetID3v1Tag(Mp3File)
         Mp3.GetID3v1Tag(Mp3File)
-        Console.WriteLine("I8 SetID3v1Tag: " & New FileInfo(Mp3File).Length & " bytes, ends with " & File.ReadAllText(Mp3File).Substring(1000))
+        Console.WriteLine("I8 SetID3v1Tag twice: " & New FileInfo(Mp3File).Length & " bytes, tag " & File.ReadAllText(Mp3File).Substring(1000, 3))
 
         ' I9, I10: Flash headers, then the reset
         Dim SwfFile As String = Path.Combine(Work, "movie.swf"), FlvFile As String = Path.Combine(Work, "clip.flv")

@@ -52,7 +52,7 @@ Namespace DirectShowLib
     End Class
 
     Public NotInheritable Class FilterCategory
-        Public Shared ReadOnly VideoInputDevice As New Guid("860bb310-5d01-11d0-bd3b-00a0c911ce86")
+        Public Shared ReadOnly AudioRendererCategory As New Guid("e0f158e1-cb04-11d0-bd4e-00a0c911ce86")
     End Class
 
     Public Class DsLong

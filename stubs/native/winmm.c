@@ -295,16 +295,15 @@ static int status(device *d, char words[][1024], int count, char *reply, size_t 
     } else if (strcasecmp(item, "time") == 0 && word_is(words, count, 3, "format")) {
         const char *names[] = {"milliseconds", "frames", "tmsf", "msf"};
         snprintf(reply, size, "%s", names[d->format]);
-    } else if (strcasecmp(item, "speed") == 0) {
-        snprintf(reply, size, "1000");
-    } else if (strcasecmp(item, "nominal") == 0 && word_is(words, count, 3, "frame") && word_is(words, count, 4, "rate")) {
+    } else if ((strcasecmp(item, "nominal") == 0 && word_is(words, count, 3, "frame") && word_is(words, count, 4, "rate"))
+               || (strcasecmp(item, "frame") == 0 && word_is(words, count, 3, "rate"))) {
         if (d->fps <= 0)
             return MCIERR_UNSUPPORTED_FUNCTION;
         snprintf(reply, size, "%.0f", d->fps * 1000);
-    } else if (strcasecmp(item, "bitspersample") == 0 || strcasecmp(item, "channels") == 0 || strcasecmp(item, "samplespersec") == 0) {
+    } else if (strcasecmp(item, "bytespersec") == 0 || strcasecmp(item, "channels") == 0 || strcasecmp(item, "samplespersec") == 0) {
         if (!d->channels)
             return MCIERR_UNSUPPORTED_FUNCTION;
-        snprintf(reply, size, "%d", strcasecmp(item, "channels") == 0 ? d->channels : strcasecmp(item, "bitspersample") == 0 ? d->bits : d->rate);
+        snprintf(reply, size, "%d", strcasecmp(item, "channels") == 0 ? d->channels : strcasecmp(item, "bytespersec") == 0 ? d->rate * d->channels * d->bits / 8 : d->rate);
     } else {
         return MCIERR_UNRECOGNIZED_KEYWORD;
     }
@@ -491,13 +490,31 @@ typedef struct {
 #define VOLUME_TYPE 0x50030001
 #define MUTE_TYPE 0x20010002
 static uint32_t mixer_values[2] = {65535, 0};
+/* Handles 1 to MIXER_HANDLES; each stays taken until mixerClose, and with none left mixerOpen
+   fails as a system out of handles does. */
+#define MIXER_HANDLES 8
+static int mixer_open[MIXER_HANDLES];
 
 int32_t mixerOpen(int32_t *phmx, uint32_t uMxId, int32_t dwCallback, int32_t dwInstance, int32_t fdwOpen)
 {
     (void)dwCallback; (void)dwInstance; (void)fdwOpen;
     if (uMxId != 0)
         return 2; /* MMSYSERR_BADDEVICEID */
-    *phmx = 1;
+    for (int i = 0; i < MIXER_HANDLES; i++) {
+        if (!mixer_open[i]) {
+            mixer_open[i] = 1;
+            *phmx = i + 1;
+            return 0;
+        }
+    }
+    return 7; /* MMSYSERR_NOMEM */
+}
+
+int32_t mixerClose(int32_t hmx)
+{
+    if (hmx < 1 || hmx > MIXER_HANDLES || !mixer_open[hmx - 1])
+        return 5; /* MMSYSERR_INVALHANDLE */
+    mixer_open[hmx - 1] = 0;
     return 0;
 }
 

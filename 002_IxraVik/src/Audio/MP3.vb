@@ -131,11 +131,11 @@ Public Class MP3
         fs.Close()
     End Sub
     ''' <summary>
-    ''' Overwrites the marker of an existing tag, or appends one at the end. Only the three marker
-    ''' bytes are written.
+    ''' Overwrites the marker of an existing tag, or appends a 128-byte tag of zeros at the end, so
+    ''' that the next call finds it. Only the three marker bytes are written.
     ''' </summary>
     Public Sub SetID3v1Tag(ByVal FileName As String)
-        Dim fs As New FileStream(FileName, FileMode.Open, FileAccess.ReadWrite, FileShare.ReadWrite)
+        Using fs As New FileStream(FileName, FileMode.Open, FileAccess.ReadWrite, FileShare.ReadWrite)
         Dim tagreader As New BinaryReader(fs)
         fs.Seek(-128, SeekOrigin.End)
         Byty = tagreader.ReadBytes(3)
@@ -145,6 +145,7 @@ Public Class MP3
             fs.Seek(-3, SeekOrigin.Current)
         Else
             fs.Seek(0, SeekOrigin.End)
+            fs.SetLength(fs.Length + 128)
         End If
 
         Dim tagwriter As New BinaryWriter(fs)
@@ -153,6 +154,7 @@ Public Class MP3
         ' Closing the writer also closes fs, which the reader shares.
         tagwriter.Close()
         tagreader.Close()
+        End Using
     End Sub
     ''' <summary>
     ''' Returns True once a frame sync is found. m_objHeaderBits then holds that header, and the
@@ -182,7 +184,7 @@ Public Class MP3
         Dim fs As FileStream
 
         Try
-            fs = New FileStream(FileName, FileMode.Open)
+            fs = New FileStream(FileName, FileMode.Open, FileAccess.Read, FileShare.Read)
             If fs.CanRead = True Then
                 fs.Position = 0
             Else

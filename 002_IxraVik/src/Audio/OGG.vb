@@ -116,6 +116,7 @@ Public Class OGG
         Str = New FileStream(AudioFilePath, FileMode.Open, FileAccess.Read, FileShare.Read) 'inicjalizacja struumienia
         br = New BinaryReader(Str) 'inicjalizacja strumienia binarnego
         m_filename = AudioFilePath
+        Try
 
         Byty = br.ReadBytes(4)
         Nstr = CvtByteToString
@@ -161,10 +162,13 @@ Public Class OGG
             Return True
 
             ' FLAC
-        ElseIf Nstr.Contains("flac") Then
+        ElseIf Nstr.Contains("FLAC") Then
             Str.Position = &H25 '8+9+12+4+4
         End If
 
+        Finally
+            Str.Close()
+        End Try
     End Function
 
 
@@ -277,9 +281,9 @@ Public Class OGG
                 ' FLAC metadata block header: type 4 in the first byte, then length bytes taken
                 ' from rawComment.Length, so the packet is 4 bytes longer than the comment.
                 newData(0) = 4
-                newData(1) = CByte(rawComment.Length >> 16)
-                newData(2) = CByte(rawComment.Length >> 8)
-                newData(3) = CByte(rawComment.Length)
+                newData(1) = CByte((rawComment.Length >> 16) And &HFF)
+                newData(2) = CByte((rawComment.Length >> 8) And &HFF)
+                newData(3) = CByte(rawComment.Length And &HFF)
                 rawComment.CopyTo(newData, 4)
             case OggCodec.Speex
                 rawData = r.ReadBytes(108)

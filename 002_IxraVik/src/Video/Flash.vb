@@ -81,9 +81,9 @@ Public Class Flash
         ' When the file does not exist, the function falls through and returns 0.
         If File.Exists(flv) Then
 
-            ' FileShare.Read lets other readers open the file at the same time. Disposing the
-            ' BinaryReader at the end of Using also closes this stream.
-            Dim tmp As FileStream = New FileStream(flv, FileMode.Open, FileAccess.Read, FileShare.Read)
+            ' FileShare.Read lets other readers open the file at the same time. Its own Using
+            ' closes this stream even when a file under 4 bytes makes the first seek throw.
+            Using tmp As FileStream = New FileStream(flv, FileMode.Open, FileAccess.Read, FileShare.Read)
             tmp.Position = tmp.Length - 4
 
             Using r As BinaryReader = New BinaryReader(tmp)
@@ -108,6 +108,7 @@ Public Class Flash
                 ' "/" always yields a Double in VB, so 15000 gives 15.0 seconds and 1500 gives
                 ' 1.5.
                 Return iLastTime / 1000
+            End Using
             End Using
         End If
     End Function
@@ -163,6 +164,8 @@ Public Class Flash
             On Error Resume Next
             ReadSignature()
             mVersion = GetNextByte()
+            ' The rest of a compressed or unknown file is no header to read.
+            If mbErrorSignature Then Exit Sub
             ReadFileLength()
             ReadFrameSize()
             ReadFrameRate()
