@@ -134,8 +134,9 @@ Partial Public Class Files
             ExecInfo.fMask = SEE_MASK_INVOKEIDLIST
             ExecInfo.nShow = 1         'SW_NORMAL = 1
             ExecInfo.lpFile = FileName
+            ExecInfo.hwnd = OwnerhWnd.ToInt32
 
-            ShellExecuteEx(ExecInfo)
+            result = ShellExecuteEx(ExecInfo)
 
             Return result
 

@@ -197,6 +197,8 @@ Partial Public Class Files
 
             On Error GoTo L0
 
+            ' The running operation still reads FileOperation, so a second one is refused first.
+            If Asynch And BackgroundWorker1.IsBusy Then Exit Function
             FileOperation = New SystemCommons.SHFILEOPSTRUCT
 
             FileOperation.hwnd = ProcessorHwnd.ToInt32
@@ -232,7 +234,7 @@ Partial Public Class Files
 
             If Asynch = True Then
                 ' RunWorkerAsync raises an error while a previous operation is still running,
-                ' which ends at L0 with False.
+                ' which ends at L0 with False; the check above already refuses it.
                 BackgroundWorker1.RunWorkerAsync()
                 Return True
             End If

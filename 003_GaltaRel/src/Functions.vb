@@ -90,6 +90,7 @@ Optional ByRef vBody As String = "Hi Ixvonix Software")
 
         EmailBuilder.Append("mailto:" & RecipientAddress)
         EmailBuilder.Append("?subject= " & Subject)
+        If Not String.IsNullOrEmpty(CCRecipientAddress) Then EmailBuilder.Append("&cc=" & CCRecipientAddress)
         EmailBuilder.Append("&body=" & vBody)
 
         Dim mailproc As New Process()
@@ -112,7 +113,8 @@ Optional ByRef vBody As String = "Hi Ixvonix Software")
 
     Function OpenAddRemovePrograms() As Boolean
         On Error Resume Next
-        If Val(Left(My.Computer.Info.OSVersion, 1)) >= 7 Then
+        ' Val reads the major and minor version, "6.1.7601" as 6.1: Windows 7 or later.
+        If Val(My.Computer.Info.OSVersion) >= 6.1 Then
             ' Shell starts the Control Panel applet without waiting for it to close.
             Shell("control.exe appwiz.cpl")
 
