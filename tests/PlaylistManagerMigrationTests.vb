@@ -92,6 +92,40 @@ Public Class PlaylistManagerMigrationTests
     End Sub
 
     <Fact>
+    Public Sub Form1ShowsWhyTheOldDatabaseCannotBeReadAndKeepsStartOff()
+        File.Delete(Path.Combine(DataDir, "Scheduler.sdf"))
+        Dim form1 As PlaylistManagerMigration.Form1 = App.MyProject.Forms.Form1
+        form1.Show()
+        Assert.Contains("database file", form1.LabelControl1.Text)
+        Assert.False(form1.SimpleButton1.Enabled)
+    End Sub
+
+    <Fact>
+    Public Sub StartIsNotFinishedWhenASaveFailsAndStillSavesTheOtherTables()
+        Sql("Schedulers", "CREATE UNIQUE INDEX ListNames ON Lists (ListName); INSERT INTO Lists (ListName) VALUES ('Morning')")
+        AddOldRows()
+        Dim form1 As PlaylistManagerMigration.Form1 = App.MyProject.Forms.Form1
+        form1.Show()
+        form1.SimpleButton1.PerformClick()
+        Assert.NotEqual("Finished", form1.LabelControl1.Text)
+        Assert.Equal(1L, Sql("Schedulers", "SELECT count(*) FROM Scheduler"))
+    End Sub
+
+    <Fact>
+    Public Sub SavingRowsDeletedMeanwhileReportsTheConflict()
+        Sql("Schedulers", "INSERT INTO Lists (ListName) VALUES ('a'); INSERT INTO Bookmarks (ListName) VALUES ('a'); INSERT INTO DailyScheduler (ListName) VALUES ('a'); INSERT INTO Scheduler (ListName) VALUES ('a')")
+        Dim form2 As PlaylistManagerMigration.Form2 = App.MyProject.Forms.Form2
+        form2.Show()
+        Dim saves As New Dictionary(Of String, Func(Of Boolean)) From {{"Lists", AddressOf form2.OleUpdateLists}, {"Bookmarks", AddressOf form2.OleUpdateBookmarks}, {"DailyScheduler", AddressOf form2.OleUpdateDaily}, {"Scheduler", AddressOf form2.OleUpdateSched}}
+        For Each save In saves
+            Sql("Schedulers", "DELETE FROM " & save.Key)
+            form2.SchedulersDataSet.Tables(save.Key).Rows(0)("ListName") = "b"
+            Assert.False(save.Value.Invoke())
+            Assert.Contains("Concurrency", App.MyProject.Forms.Form1.LabelControl1.Text)
+        Next
+    End Sub
+
+    <Fact>
     Public Sub DBExeDeletesAndUpdatesTheRowsMatchingItsColumns()
         Sql("Schedulers", "INSERT INTO Bookmarks (Definition, Description, ListName) VALUES ('a', 'x', 'L1'), ('b', 'x', 'L1'), ('c', 'y', 'L2'), ('d', 'x', 'L2')")
         Dim db As New DBExe()

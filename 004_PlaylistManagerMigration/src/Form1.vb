@@ -6,8 +6,8 @@ Imports DevExpress.XtraEditors
 Public Class Form1
 
   Private Sub SimpleButton1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SimpleButton1.Click
-    ' Any statement that throws is skipped and the next one runs, so a failed row or update does
-    ' not stop the later tables.
+    ' Any statement that throws is skipped and the next one runs, so a failed row does not stop
+    ' the later tables.
     On Error Resume Next
 
     Dim OldConnectionString As String = My.Settings.SchedulerConnectionString
@@ -110,22 +110,24 @@ Public Class Form1
       SchedulerDataSet.Scheduler.Rows.Clear()
     End If
 
-    ' These run once, after all four tables have been copied.
-    Form2.OleUpdateLists()
-    Form2.OleUpdateBookmarks()
-    Form2.OleUpdateDaily()
-    Form2.OleUpdateSched()
-
-    LabelControl1.Text = "Finished"
+    ' These run once, after all four tables have been copied, each putting its outcome on the label.
+    ' "Finished" follows only when all four were saved.
+    If Form2.OleUpdateLists() And Form2.OleUpdateBookmarks() And Form2.OleUpdateDaily() And Form2.OleUpdateSched() Then
+      LabelControl1.Text = "Finished"
+    End If
   End Sub
 
   Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
     On Error Resume Next
-    ' If a Fill throws, its table stays empty and the click handler skips copying that table.
+    ' If a Fill throws, its table stays empty; the label then shows why and Start stays off.
     Me.SchedulerTableAdapter.Fill(Me.SchedulerDataSet.Scheduler)
     Me.ListsTableAdapter.Fill(Me.SchedulerDataSet.Lists)
     Me.DailySchedulerTableAdapter.Fill(Me.SchedulerDataSet.DailyScheduler)
     Me.BookmarksTableAdapter.Fill(Me.SchedulerDataSet.Bookmarks)
+    If Err.Number <> 0 Then
+      LabelControl1.Text = Err.Description
+      SimpleButton1.Enabled = False
+    End If
 
   End Sub
 End Class

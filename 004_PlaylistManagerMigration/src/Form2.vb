@@ -28,16 +28,17 @@ Public Class Form2
             ' does not send them again.
             Me.SchedulersDataSet.Bookmarks.AcceptChanges()
         Catch myException As System.Data.DBConcurrencyException
-
+            err_flag = True
+            Form1.LabelControl1.Text = myException.Message
         Catch myException2 As Exception
             err_flag = True
             Form1.LabelControl1.Text = myException2.Message
         Finally
-            ' The success text appears only when no general exception set the error message.
+            ' The success text appears only when no exception set the error message.
             If err_flag = False Then Form1.LabelControl1.Text = "Bookmarks updated"
         End Try
 
-        ' True means the save raised no general exception.
+        ' True means the save raised no exception.
         Return Not (err_flag)
     End Function
 
@@ -49,7 +50,8 @@ Public Class Form2
             Me.DailySchedulerTableAdapter.Update(Me.SchedulersDataSet.DailyScheduler)
             Me.SchedulersDataSet.DailyScheduler.AcceptChanges()
         Catch myException As System.Data.DBConcurrencyException
-
+            err_flag = True
+            Form1.LabelControl1.Text = myException.Message
         Catch myException2 As Exception
             err_flag = True
             Form1.LabelControl1.Text = myException2.Message
@@ -68,7 +70,8 @@ Public Class Form2
             Me.SchedulerTableAdapter.Update(Me.SchedulersDataSet.Scheduler)
             Me.SchedulersDataSet.Scheduler.AcceptChanges()
         Catch myException As System.Data.DBConcurrencyException
-
+            err_flag = True
+            Form1.LabelControl1.Text = myException.Message
         Catch myException2 As Exception
             err_flag = True
             Form1.LabelControl1.Text = myException2.Message
@@ -87,7 +90,8 @@ Public Class Form2
             Me.ListsTableAdapter.Update(Me.SchedulersDataSet.Lists)
             Me.SchedulersDataSet.Lists.AcceptChanges()
         Catch myException As System.Data.DBConcurrencyException
-
+            err_flag = True
+            Form1.LabelControl1.Text = myException.Message
         Catch myException2 As Exception
             err_flag = True
             Form1.LabelControl1.Text = myException2.Message

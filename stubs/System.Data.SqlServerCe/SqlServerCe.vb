@@ -11,7 +11,18 @@ Namespace System.Data.SqlServerCe
         Inherits DbConnection
 
         Friend ReadOnly Inner As New SqliteConnection()
-        Public Overrides Property ConnectionString As String = ""
+        Private _connectionString As String = ""
+
+        ''' <summary>As in SQL CE, it cannot be changed while the connection is open.</summary>
+        Public Overrides Property ConnectionString As String
+            Get
+                Return _connectionString
+            End Get
+            Set(value As String)
+                If State = ConnectionState.Open Then Throw New InvalidOperationException("The connection string cannot be changed while the connection is open.")
+                _connectionString = value
+            End Set
+        End Property
 
         Public Overrides ReadOnly Property Database As String
             Get

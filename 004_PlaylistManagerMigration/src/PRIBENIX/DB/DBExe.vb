@@ -24,16 +24,16 @@ Public Class DBExe
 
     ''' <summary>
     ''' Returns True when no exception was raised, so a connection that was already open also counts
-    ''' as success.
+    ''' as success; it is left on the connection string it was opened with.
     ''' </summary>
     Public Function OpenMyConnectionOnDemand(ByVal MyConnectionString As String) As Boolean
         Dim HasError As Boolean
         Try
-            MyConnection.ConnectionString = MyConnectionString
             If MyConnection.State = ConnectionState.Open Then
                 Exit Try
             End If
             If MyConnection.State <> ConnectionState.Open Then
+                MyConnection.ConnectionString = MyConnectionString
                 MyConnection.Open()
             End If
         Catch ex As Exception
@@ -77,8 +77,8 @@ Public Class DBExe
     Public Function DeleteTable(ByVal TableName As String, ByVal MyConnectionString As String) As Boolean
         Dim HasError As Boolean
         Try
-            MyConnection.ConnectionString = MyConnectionString
             If MyConnection.State = ConnectionState.Closed Then
+                MyConnection.ConnectionString = MyConnectionString
                 MyConnection.Open()
             End If
             ' Passing a Boolean selects the overload that uses the now-open connection.
