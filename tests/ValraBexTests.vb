@@ -40,6 +40,8 @@ Public Class ValraBexTests
         Reg.DeleteKey(True, "Profiles")
         Assert.False(Reg.KeyExists(False, key, Reg.ERegRoot.eRegRoot_HKeyCurrentUser))
         Assert.Equal("gone", Reg.GetValueOtherKeys(key, "Size", "gone"))
+        Reg.RootKey = CType(0, Reg.ERegRoot)
+        Assert.False(Reg.CreateKey(False, key))
     End Sub
 
     <Fact>

@@ -158,7 +158,8 @@ Public Class Reg
             Case ERegRoot.eRegRoot_HKeyUsers
                 Key3 = My.Computer.Registry.Users.CreateSubKey(KeyName)
         End Select
-        If Key3.Name IsNot Nothing Then
+        ' Key3 is tested first: an error in the condition would resume inside the If.
+        If Key3 IsNot Nothing AndAlso Key3.Name IsNot Nothing Then
             CreateKey = True
         End If
         Key3.Close()
