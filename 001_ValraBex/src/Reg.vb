@@ -138,7 +138,7 @@ Public Class Reg
     Public Shared Function CreateKey(ByRef UsePreset As Boolean, ByRef KeyName As String) As Boolean
 
         On Error Resume Next
-        Dim Key3 As RegistryKey = Nothing
+        Dim Key As RegistryKey = Nothing
         If (UsePreset) Then
             ' KeyName is ByRef, so the caller's variable receives the full path. With SoftName
             ' "Editor" and KeyName "Options", it becomes the vendor prefix, then "Editor\Options".
@@ -146,23 +146,23 @@ Public Class Reg
         End If
         Select Case m_RootKey
             Case ERegRoot.eRegRoot_HKeyClassesRoot
-                Key3 = My.Computer.Registry.ClassesRoot.CreateSubKey(KeyName)
+                Key = My.Computer.Registry.ClassesRoot.CreateSubKey(KeyName)
             Case ERegRoot.eRegRoot_HKeyCurrentConfig
-                Key3 = My.Computer.Registry.CurrentConfig.CreateSubKey(KeyName)
+                Key = My.Computer.Registry.CurrentConfig.CreateSubKey(KeyName)
             Case ERegRoot.eRegRoot_HKeyCurrentUser
-                Key3 = My.Computer.Registry.CurrentUser.CreateSubKey(KeyName)
+                Key = My.Computer.Registry.CurrentUser.CreateSubKey(KeyName)
             Case ERegRoot.eRegRoot_HKeyDynData
-                Key3 = My.Computer.Registry.DynData.CreateSubKey(KeyName)
+                Key = My.Computer.Registry.DynData.CreateSubKey(KeyName)
             Case ERegRoot.eRegRoot_HKeyLocalMachine
-                Key3 = My.Computer.Registry.LocalMachine.CreateSubKey(KeyName)
+                Key = My.Computer.Registry.LocalMachine.CreateSubKey(KeyName)
             Case ERegRoot.eRegRoot_HKeyUsers
-                Key3 = My.Computer.Registry.Users.CreateSubKey(KeyName)
+                Key = My.Computer.Registry.Users.CreateSubKey(KeyName)
         End Select
-        ' Key3 is tested first: an error in the condition would resume inside the If.
-        If Key3 IsNot Nothing AndAlso Key3.Name IsNot Nothing Then
+        ' Key is tested first: an error in the condition would resume inside the If.
+        If Key IsNot Nothing AndAlso Key.Name IsNot Nothing Then
             CreateKey = True
         End If
-        Key3.Close()
+        Key.Close()
         Return CreateKey
     End Function
     ''' <summary>
@@ -285,7 +285,7 @@ Public Class Reg
         Dim Ret As Integer
         Dim nNameSize As Integer
         Dim ValueName As String
-        Dim lpcMaxValueLen As Integer, cValues As Decimal
+        Dim lpcMaxValueLen As Integer, LastWriteTime As Long
         Dim I As Integer
         On Error Resume Next
 
@@ -298,7 +298,7 @@ Public Class Reg
         If Ret = ERROR_SUCCESS Then
             ' The 9th argument receives the length of the longest value name in characters,
             ' without its terminating null.
-            Ret = RegQueryInfoKey(hKey, vbNullString, 0&, 0, 0, 0, 0, 0, lpcMaxValueLen, 0, 0, Convert.ToInt32(cValues))
+            Ret = RegQueryInfoKey(hKey, vbNullString, 0&, 0, 0, 0, 0, 0, lpcMaxValueLen, 0, 0, LastWriteTime)
 
             Do While Ret = ERROR_SUCCESS
                 ' One extra character makes room for the null. For a longest name of 12
@@ -498,7 +498,6 @@ Public Class Reg
     ''' </summary>
     Public Shared Function AssociateFile(ByVal Extension As String, ByRef Description As String, ByRef Icon As String) As Boolean
         On Error Resume Next
-        Dim ERG As Boolean
         Dim Key As RegistryKey
         Dim ProgIDName As String = My.Application.Info.AssemblyName & Extension
         Dim CommandLine As String
@@ -533,8 +532,7 @@ Public Class Reg
 
         Key.SetValue("", CommandLine)
         Key.Close()
-        ERG = (Err.Number = 0)
-        Return ERG
+        Return Err.Number = 0
     End Function
 
 End Class
