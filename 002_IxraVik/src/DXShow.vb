@@ -182,13 +182,11 @@ Public Class DXShow
 
             ' Rounds to whole seconds before scaling: 183.4 s gives 183000 ms.
             MediaInfo.MediaInfos.Duration = CInt(tempDuration) * 1000
-            MediaInfo.MediaInfos.TimeLength = TimeSpan.FromMilliseconds(Convert.ToDouble(Math.Round(MediaInfo.MediaInfos.Duration))).ToString
+            MediaInfo.MediaInfos.TimeLength = TimeSpan.FromMilliseconds(MediaInfo.MediaInfos.Duration).ToString
             ' A name with no extension makes Remove throw; On Error Resume Next carries on past
             ' it.
-            Dim audtype As String = UCase(IO.Path.GetExtension(FileName)).Remove(0, 1)
-
             ' Bitrate, channel and frequency parts appear only when they hold a value.
-            MediaInfo.MediaInfos.FormString = UCase(IO.Path.GetExtension(FileName)).Remove(0, 1) & CStr(IIf(MediaInfo.MediaInfos.Bitrate > 0, " - Bitrate: " & MediaInfo.MediaInfos.BitrateStr, " -")) & CStr(IIf(MediaInfo.MediaInfos.StereoMode > "", " Channel: " & MediaInfo.MediaInfos.StereoMode, "")) & CStr(IIf(MediaInfo.MediaInfos.Frequency > 0, " Frequency: " & CStr(MediaInfo.MediaInfos.Frequency), "")) & " Time: " & MediaInfo.MediaInfos.TimeLength
+            MediaInfo.MediaInfos.FormString = UCase(IO.Path.GetExtension(FileName)).Remove(0, 1) & IIf(MediaInfo.MediaInfos.Bitrate > 0, " - Bitrate: " & MediaInfo.MediaInfos.BitrateStr, " -") & IIf(MediaInfo.MediaInfos.StereoMode > "", " Channel: " & MediaInfo.MediaInfos.StereoMode, "") & IIf(MediaInfo.MediaInfos.Frequency > 0, " Frequency: " & CStr(MediaInfo.MediaInfos.Frequency), "") & " Time: " & MediaInfo.MediaInfos.TimeLength
 
             ' A new graph starts at normal speed, so the cached rate is reset to match.
             currentPlaybackRate = 1.0R
@@ -313,9 +311,7 @@ Public Class DXShow
             mediaPosition.get_Duration(D)
             ' Same whole-second rounding as PlayerStart; mediaPosition must already be set.
             MediaInfo.MediaInfos.Duration = CInt(D) * 1000
-            MediaInfo.MediaInfos.TimeLength = TimeSpan.FromMilliseconds(Convert.ToDouble(Math.Round(MediaInfo.MediaInfos.Duration))).ToString
-
-            Dim AudType As String = UCase(IO.Path.GetExtension(FileName)).Remove(0, 1)
+            MediaInfo.MediaInfos.TimeLength = TimeSpan.FromMilliseconds(MediaInfo.MediaInfos.Duration).ToString
 
         End Sub
 

@@ -631,11 +631,11 @@ Public Class MCI
             MediaInfo.MediaInfos.MediaRectangle = GetDefaultSizeLocation(Aliaso)
 
             ' A path with no extension makes Remove throw. On Error Resume Next then skips the
-            ' assignment, and BasicD stays Nothing, which joins as empty text.
-            Dim BasicD As String = UCase(System.IO.Path.GetExtension(FileToOpen)).Remove(0, 1)
+            ' assignment, and FileType stays Nothing, which joins as empty text.
+            Dim FileType As String = UCase(System.IO.Path.GetExtension(FileToOpen)).Remove(0, 1)
 
             ' For example "AVI - W: 640 H: 480 - 00:02:05".
-            MediaInfo.MediaInfos.FormString = BasicD & " - W: " & MediaInfo.MediaInfos.MediaRectangle.Width & " H: " & MediaInfo.MediaInfos.MediaRectangle.Height & " - " & MediaInfo.MediaInfos.TimeLength
+            MediaInfo.MediaInfos.FormString = FileType & " - W: " & MediaInfo.MediaInfos.MediaRectangle.Width & " H: " & MediaInfo.MediaInfos.MediaRectangle.Height & " - " & MediaInfo.MediaInfos.TimeLength
 
             ' if we are looking for simple info, then pretty much the opening of the file is probably just for info and then
             ' closing it.  Not always mind you, but to not run of out of the alias numbers with so 100 medias on screen, then lets 
@@ -872,25 +872,25 @@ Public Class MCI
         ' -----------------------------------------------------------------------------------------
         Private Function SetTimeFormat(ByVal TF As TimeFormat) As Integer
             On Error Resume Next
-            Dim TimeZone As String
+            Dim TimeFormatText As String
 
             Select Case TF
                 ' Set time format to milliseconds
                 '(ByVal MCIcomand As String, ByVal ReturnString As String, ByVal ReturnLength As Long, ByVal Handler As Long) As Long
                 Case TimeFormat.MS
-                    TimeZone = "milliseconds"
+                    TimeFormatText = "milliseconds"
                     ' Set time format to frames
                 Case TimeFormat.MSF
-                    TimeZone = "msf wait"
+                    TimeFormatText = "msf wait"
                     ' Set time format as TMSF
                 Case TimeFormat.TMSF
-                    TimeZone = "tmsf wait"
+                    TimeFormatText = "tmsf wait"
                 Case Else 'Set time format as TMSF
-                    TimeZone = "tmsf wait"
+                    TimeFormatText = "tmsf wait"
             End Select
 
             ' Always addresses alias "cd", so it affects only the device opened by OpenDevice.
-            Return mciSendString("set cd time format " & " " & TimeZone, sReturn, sReturn.Length, 0)
+            Return mciSendString("set cd time format " & " " & TimeFormatText, sReturn, sReturn.Length, 0)
         End Function
 #End Region
 

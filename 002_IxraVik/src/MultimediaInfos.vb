@@ -159,7 +159,7 @@ Public Class Mixer
 
     ''' <summary>
     ''' Laid out as 108 bytes of fields plus 11 reserved Integers, so Marshal.SizeOf gives 152
-    ''' (&amp;H98). MixelLineData hard-codes that same size. Strings are fixed ANSI buffers of 16
+    ''' (&amp;H98). MixerLineData hard-codes that same size. Strings are fixed ANSI buffers of 16
     ''' and 64 bytes, which matches the A entry points.
     ''' </summary>
     Private Structure MIXERCONTROL
@@ -260,9 +260,9 @@ Public Class Mixer
         End If
         If GetMixerControl(CurrentMixer, MIXERLINE_COMPONENTTYPE_DST_SPEAKERS, MIXERCONTROL_CONTROLTYPE_VOLUME, TempMixerControl) Then
 
-            ' The 0 passed as component type is not used. MixelLineData always looks up the
+            ' The 0 passed as component type is not used. MixerLineData always looks up the
             ' speakers line and fetches the control again into TempMixerControl.
-            GetVolume = MixelLineData(CurrentMixer, 0, MIXERCONTROL_CONTROLTYPE_VOLUME, TempMixerControl)
+            GetVolume = MixerLineData(CurrentMixer, 0, MIXERCONTROL_CONTROLTYPE_VOLUME, TempMixerControl)
         Else
         End If
         mixerClose(CurrentMixer)
@@ -276,7 +276,7 @@ Public Class Mixer
         End If
         If GetMixerControl(CurrentMixer, MIXERLINE_COMPONENTTYPE_DST_SPEAKERS, MIXERCONTROL_CONTROLTYPE_MUTE, TempMixerControl) Then
             ' A stored 1 becomes -1, which CBool turns into True. 0 gives False.
-            GetMute = CBool(-MixelLineData(CurrentMixer, 0, MIXERCONTROL_CONTROLTYPE_MUTE, TempMixerControl))
+            GetMute = CBool(-MixerLineData(CurrentMixer, 0, MIXERCONTROL_CONTROLTYPE_MUTE, TempMixerControl))
         Else
         End If
         mixerClose(CurrentMixer)
@@ -321,7 +321,7 @@ Public Class Mixer
         On Error Resume Next
         Dim mxl As MIXERLINE
         Dim mxlc As MIXERLINECONTROLS
-        Dim mcHwnd As System.IntPtr
+        Dim ControlBuffer As System.IntPtr
         Dim lRtn As Integer
         mxlc = New MIXERLINECONTROLS
         mxl = New MIXERLINE
@@ -340,9 +340,9 @@ Public Class Mixer
             ' cbmxctrl and mxc.cbStruct both come from Marshal.SizeOf(mxc), which is 152 bytes.
             mxlc.cbmxctrl = System.Runtime.InteropServices.Marshal.SizeOf(mxc)
             ' Allocate a buffer for the control
-            mcHwnd = System.Runtime.InteropServices.Marshal.AllocHGlobal( _
+            ControlBuffer = System.Runtime.InteropServices.Marshal.AllocHGlobal( _
             System.Runtime.InteropServices.Marshal.SizeOf(mxc))
-            mxlc.pamxctrl = mcHwnd
+            mxlc.pamxctrl = ControlBuffer
             ' Get the control
             mxc.cbStruct = System.Runtime.InteropServices.Marshal.SizeOf(mxc)
             lRtn = mixerGetLineControls(CurrentMixer, mxlc, MIXER_GETLINECONTROLSF_ONEBYTYPE)
@@ -352,10 +352,10 @@ Public Class Mixer
                 mxc = Runtime.InteropServices.Marshal.PtrToStructure(mxlc.pamxctrl, GetType(MIXERCONTROL))
                 ' The buffer is freed on both outcomes of the second call. If the first call
                 ' fails, nothing is allocated.
-                System.Runtime.InteropServices.Marshal.FreeHGlobal(mcHwnd)
+                System.Runtime.InteropServices.Marshal.FreeHGlobal(ControlBuffer)
                 Return True
             End If
-            System.Runtime.InteropServices.Marshal.FreeHGlobal(mcHwnd)
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(ControlBuffer)
             Return Nothing
         End If
         Return Nothing
@@ -403,7 +403,7 @@ Public Class Mixer
     ''' Reads the current value of ctrlType on the speakers line and overwrites mxc with the control
     ''' it finds. Returns the first channel's DWORD, or 0 if the line lookup or the read fails.
     ''' </summary>
-    Private Shared Function MixelLineData(ByVal CurrentMixer As Integer, ByVal componentType As Integer, ByVal ctrlType As Integer, ByRef mxc As MIXERCONTROL) As Integer
+    Private Shared Function MixerLineData(ByVal CurrentMixer As Integer, ByVal componentType As Integer, ByVal ctrlType As Integer, ByRef mxc As MIXERCONTROL) As Integer
         On Error Resume Next
         Dim cbDetailsSize As Integer, lRtn As Integer, mxlc As MIXERLINECONTROLS, cbmxctrlSize As Integer, mxl As MIXERLINE
         Dim lplChannelVolume As System.IntPtr, cbStructSize As Integer, mxcd As MIXERCONTROLDETAILS, cVolume As MIXERCONTROLDETAILS_UNSIGNED
@@ -436,7 +436,7 @@ Public Class Mixer
                 ' Failiure.
                 ' Deallocate the unmanaged memory held by mxlc
                 System.Runtime.InteropServices.Marshal.FreeCoTaskMem(mxlc.pamxctrl)
-                MixelLineData = 0
+                MixerLineData = 0
             End If
 
             ' Get the memory size of the volume data.
@@ -455,7 +455,7 @@ Public Class Mixer
             ' line.
             If lRtn = MMSYSERR_NOERROR Then cVolume = System.Runtime.InteropServices.Marshal.PtrToStructure(mxcd.paDetails, GetType(MIXERCONTROLDETAILS_UNSIGNED))
             System.Runtime.InteropServices.Marshal.FreeCoTaskMem(mxcd.paDetails)
-            MixelLineData = cVolume.dwValue
+            MixerLineData = cVolume.dwValue
         Else
         End If
     End Function

@@ -87,10 +87,10 @@ Public Class Flash
             tmp.Position = tmp.Length - 4
 
             Using r As BinaryReader = New BinaryReader(tmp)
-                Dim last3byte() As Byte = r.ReadBytes(4)
-                Array.Reverse(last3byte)
+                Dim lastTagSize() As Byte = r.ReadBytes(4)
+                Array.Reverse(lastTagSize)
 
-                Dim lastTagPos As Int32 = BitConverter.ToInt32(last3byte, 0)
+                Dim lastTagPos As Int32 = BitConverter.ToInt32(lastTagSize, 0)
 
                 tmp.Position = tmp.Length - lastTagPos
 
