@@ -218,12 +218,12 @@ Public Class Flash
         ' Get the movie frame count from the movie header
         Private Sub ReadFrameCount()
             On Error Resume Next
-            Dim bLow As Integer = 0
+            Dim count As Integer = 0
             For iIndex As Integer = 0 To 1
                 ' Little-endian UI16: the bytes 0x2C then 0x01 give 44 + 256 = 300.
-                bLow = bLow + (CInt(GetNextByte()) << (8 * iIndex))
+                count = count + (CInt(GetNextByte()) << (8 * iIndex))
             Next
-            MediaInfo.MediaInfos.FrameCount = bLow
+            MediaInfo.MediaInfos.FrameCount = count
         End Sub
 
         ''' <summary>
