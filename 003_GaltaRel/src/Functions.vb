@@ -16,13 +16,13 @@ Public Class Functions
         Dim search As ManagementObjectSearcher = New ManagementObjectSearcher(query)
         Dim info As ManagementObject
 
-        Dim OSpec As String = String.Empty
+        Dim ProcessorId As String = String.Empty
         For Each info In search.Get
 
-            OSpec = info("processorId").ToString
+            ProcessorId = info("processorId").ToString
         Next
 
-        Return OSpec
+        Return ProcessorId
 
     End Function
 

@@ -125,7 +125,6 @@ Partial Public Class Files
             On Error Resume Next
 
             Dim ExecInfo As SHELLEXECUTEINFO = New SHELLEXECUTEINFO
-            Dim result As Integer
 
             ' The shell rejects the call unless cbSize equals the structure size.
             ExecInfo.cbSize = Marshal.SizeOf(ExecInfo)
@@ -136,9 +135,7 @@ Partial Public Class Files
             ExecInfo.lpFile = FileName
             ExecInfo.hwnd = OwnerhWnd.ToInt32
 
-            result = ShellExecuteEx(ExecInfo)
-
-            Return result
+            Return ShellExecuteEx(ExecInfo)
 
         End Function
 
@@ -156,7 +153,7 @@ Partial Public Class Files
 
             Try
 
-                If ShowoInfo > -1 Then RaiseMyEvent(4, 45, 0, 0, String.Empty, String.Empty, String.Empty, GivenPath, 0, 0)
+                If ShowoInfo > -1 Then RaiseMyEvent(ConnectionTypes.Info, 45, 0, 0, String.Empty, String.Empty, String.Empty, GivenPath, 0, 0)
 
                 ' Cleared first because the Finally block treats an empty Erroro as success.
                 FII.Erroro = ""
@@ -174,7 +171,7 @@ Partial Public Class Files
                 sBufferSize = Marshal.SizeOf(FInfo.GetType)
                 ImageListHandle = IntPtr.Zero
                 ' The flags ask for the type name and icon index read below.
-                ImageListHandle = SystemCommons.SHGetFileInfo(GivenPath, 0, FInfo, sBufferSize, &H1 Or &H4000 Or &H400 Or &H10)
+                ImageListHandle = SystemCommons.SHGetFileInfo(GivenPath, 0, FInfo, sBufferSize, &H1 Or &H4000 Or SystemCommons.FileInfoFlags.SHGFI_TYPENAME Or SystemCommons.FileInfoFlags.SHGFI_USEFILEATTRIBUTES)
                 FII.Description = FInfo.szTypeName
                 FII.IconIndex = FInfo.iIcon
 
@@ -192,7 +189,7 @@ Partial Public Class Files
             Catch ex As Exception
 
                 FII.Erroro = ex.Message
-                If ShowoInfo > -1 Then RaiseMyEvent(3, 56, 0, 0, IO.Path.GetFileName(GivenPath), "", "", ex.Message, 0, 0)
+                If ShowoInfo > -1 Then RaiseMyEvent(ConnectionTypes.ErrorStop, 56, 0, 0, IO.Path.GetFileName(GivenPath), "", "", ex.Message, 0, 0)
 
                 Return False
 
@@ -224,10 +221,8 @@ Partial Public Class Files
             On Error Resume Next
 
             Dim Info As SystemCommons.SHFILEINFO
-            Dim InfoSize As Integer
 
             Info = New SystemCommons.SHFILEINFO
-            InfoSize = Marshal.SizeOf(Info)
             SystemCommons.SHGetFileInfo(m_sFileName, 0, Info, Marshal.SizeOf(Info), SystemCommons.FileInfoFlags.SHGFI_TYPENAME Or SystemCommons.FileInfoFlags.SHGFI_USEFILEATTRIBUTES)
             Return Info.szTypeName
 
@@ -242,19 +237,19 @@ Partial Public Class Files
 
             On Error Resume Next
 
-            Dim Exta As String
+            Dim Extension As String
             Dim shLink As IWshRuntimeLibrary.IWshShortcut
-            Dim ShowAttr As FileAttributes
+            Dim TargetAttributes As FileAttributes
 
-            Exta = IO.Path.GetExtension(vPathToCheck)
+            Extension = IO.Path.GetExtension(vPathToCheck)
 
             ' The string comparison follows Option Compare Text, so ".LNK" matches too.
-            If Exta = ".lnk" Then
+            If Extension = ".lnk" Then
 
                 shLink = New IWshRuntimeLibrary.WshShell().CreateShortcut(vPathToCheck)
                 IfLink = shLink.TargetPath
-                Exta = IO.Path.GetExtension(shLink.TargetPath)
-                FII.Extension = Exta
+                Extension = IO.Path.GetExtension(shLink.TargetPath)
+                FII.Extension = Extension
                 FII.Path = shLink.TargetPath
                 FII.Description = shLink.Description
                 ' AttributesDesc carries the shortcut's arguments.
@@ -263,10 +258,10 @@ Partial Public Class Files
                 FII.IconLocation = shLink.IconLocation
                 FII.WorkingDirectory = shLink.WorkingDirectory
                 FII.WindowStyle = shLink.WindowStyle
-                ShowAttr = My.Computer.FileSystem.GetFileInfo(shLink.TargetPath).Attributes
+                TargetAttributes = My.Computer.FileSystem.GetFileInfo(shLink.TargetPath).Attributes
 
                 ' A missing target leaves Exists False on either branch.
-                If (ShowAttr And FileAttributes.Directory) <> 0 Then
+                If (TargetAttributes And FileAttributes.Directory) <> 0 Then
                     FII.Exists = My.Computer.FileSystem.DirectoryExists(shLink.TargetPath)
                     FII.ISDirectory = True
                 Else
@@ -358,12 +353,12 @@ L1:
 
             On Error Resume Next
 
-            Dim Exta As String
+            Dim Extension As String
             Dim shLink As IWshRuntimeLibrary.IWshShortcut
-            Dim ShowAttr As FileAttributes
+            Dim TargetAttributes As FileAttributes
 
-            Exta = IO.Path.GetExtension(vLinkToCheck)
-            If Exta = ".lnk" Then
+            Extension = IO.Path.GetExtension(vLinkToCheck)
+            If Extension = ".lnk" Then
                 shLink = New IWshRuntimeLibrary.WshShell().CreateShortcut(vLinkToCheck)
                 FII.Extension = IO.Path.GetExtension(shLink.TargetPath)
                 FII.Path = shLink.TargetPath
@@ -373,9 +368,9 @@ L1:
                 FII.IconLocation = shLink.IconLocation
                 FII.WorkingDirectory = shLink.WorkingDirectory
                 FII.WindowStyle = shLink.WindowStyle
-                ShowAttr = My.Computer.FileSystem.GetFileInfo(shLink.TargetPath).Attributes
+                TargetAttributes = My.Computer.FileSystem.GetFileInfo(shLink.TargetPath).Attributes
 
-                If (ShowAttr And FileAttributes.Directory) <> 0 Then
+                If (TargetAttributes And FileAttributes.Directory) <> 0 Then
                     FII.Exists = My.Computer.FileSystem.DirectoryExists(shLink.TargetPath)
                     FII.ISDirectory = True
                 Else

@@ -247,7 +247,7 @@ Partial Public Class Files
             ' failed even with a zero return value.
             If FileOperation.fAnyOperationsAborted Then
                 AllOk = False
-                RaiseMyEvent(12, 0, 0, 0, String.Empty, String.Empty, String.Empty, "FileCopy", True, 0)
+                RaiseMyEvent(ConnectionTypes.Done, 0, 0, 0, String.Empty, String.Empty, String.Empty, "FileCopy", True, 0)
             End If
 
             Return AllOk
@@ -493,7 +493,7 @@ L0:
             FileOperation = New SystemCommons.SHFILEOPSTRUCT
 
             ' e.Result is never set.
-            RaiseMyEvent(12, 0, 0, 0, String.Empty, String.Empty, String.Empty, "FileCopy", e.Cancelled, Nothing)
+            RaiseMyEvent(ConnectionTypes.Done, 0, 0, 0, String.Empty, String.Empty, String.Empty, "FileCopy", e.Cancelled, Nothing)
 
         End Sub
 
