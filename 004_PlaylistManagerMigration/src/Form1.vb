@@ -10,11 +10,7 @@ Public Class Form1
     ' the later tables.
     On Error Resume Next
 
-    Dim OldConnectionString As String = My.Settings.SchedulerConnectionString
     Dim NewConnectionString As String = My.Settings.SchedulersConnectionString
-    Dim DataDir As String
-
-    DataDir = CStr(AppDomain.CurrentDomain.GetData("DataDirectory"))
 
     'This forces the schedulers source database to load
     Form2.Show()
