@@ -331,7 +331,7 @@ L0:
             Dim DelFiles As String
             Dim arrayCustom(12) As String
             Dim arrayNoCustom() As String
-            Dim Fsa As ReadOnlyCollection(Of String)
+            Dim FoundFiles As ReadOnlyCollection(Of String)
 
             Dim i, ii As Integer
             Dim Paths() As String
@@ -364,12 +364,12 @@ L0:
 
                 If Folders.IsFolder(fil) Then
 
-                    Fsa = My.Computer.FileSystem.GetFiles(fil,
+                    FoundFiles = My.Computer.FileSystem.GetFiles(fil,
                                                                    FileIO.SearchOption.SearchAllSubDirectories,
                                                                    arrayNoCustom)
 
-                    For ii = 0 To Fsa.Count - 1
-                        DelFiles = DelFiles & Fsa(ii) & ControlChars.NullChar
+                    For ii = 0 To FoundFiles.Count - 1
+                        DelFiles = DelFiles & FoundFiles(ii) & ControlChars.NullChar
                     Next
                 Else
                     ' A plain file matches when an ending occurs anywhere in its path, not only at
